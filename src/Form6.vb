@@ -45,7 +45,7 @@ Public Class Form6
          SecName, KeyName, DefValue, TmpVar, Len(TmpVar), Filename)
         ' The API writes a NUL after the value, so the text before the first NUL is the value; a
         ' missing key yields DefValue.
-        IniFileRead = Strings.Left(TmpVar, InStr(TmpVar, Chr$(0)) - 1)
+        IniFileRead = Strings.Left(TmpVar, InStr(TmpVar, Chr(0)) - 1)
 
     End Function
 
