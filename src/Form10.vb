@@ -91,7 +91,7 @@ Public Class Form10
         ' Spreads about 800 progress units over the rows, e.g. 400 rows gives 2 per row; the bar
         ' is set to Maximum after the loop anyway.
         bar_count1 = 800 / DataGridView2.RowCount
-        stock_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\rpp_stock\stock.mdb"
+        stock_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\weltera_stock\stock.mdb"
         Dim stockConection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" _
         & "Data Source=" & stock_mdb)
         Dim stockcmd As System.Data.OleDb.OleDbCommand = stockConection.CreateCommand()

@@ -61,7 +61,7 @@ Public Class Form11
         Form12.ProgressBar1.Maximum = 9000
         Form12.ProgressBar1.Value = 0
 
-        documentPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\rpp_stock\stock.ini"
+        documentPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\weltera_stock\stock.ini"
 
         Dim cn_cs As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Dim cm_cs As OleDbCommand = cn_cs.CreateCommand

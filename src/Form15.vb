@@ -1051,7 +1051,7 @@ Partial Public Class Form15
     ''' </summary>
     Private Sub yakhot_file()
         'ファイル選択
-        Dim folder As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\rpp_stock\"  'fileが格納されているDirectory
+        Dim folder As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\weltera_stock\"  'fileが格納されているDirectory
         Dim flist() As String = IO.Directory.GetFiles(folder, "*", IO.SearchOption.AllDirectories)  'directory内の全fileを取得
 
         Dim sdir As String() '条件にマッチしたfile,dir名格納用

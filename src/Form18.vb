@@ -121,7 +121,7 @@ Public Class Form18
         Form23.ProgressBar1.Value = 0
         ' Settings come from stock.ini under My Documents; with no csv_folder the date-named file
         ' goes to the desktop.
-        documentPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\rpp_stock\stock.ini"
+        documentPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\weltera_stock\stock.ini"
         csv_folder = IniFileRead("RPP_stock", "csv_folder", "", documentPath)
         If csv_folder <> "" Then
             csv_filename = csv_folder & "\stock(" & Format(Now, "yyyy年MM月dd日") & ").csv"

@@ -127,7 +127,7 @@ Public Class Form28
         ' example, 400 rows gives 2 per row. Fix drops the remainder, and the bar is set to its
         ' maximum after the loop.
         bar_count1 = Fix(800 / Me.DataGridView2.RowCount)
-        stock_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\rpp_stock\stock.mdb"
+        stock_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\weltera_stock\stock.mdb"
 
         Dim con As New System.Data.OleDb.OleDbConnection _
    ("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & stock_mdb)

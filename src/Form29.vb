@@ -19,7 +19,7 @@ Public Class Form29
         dir_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\RPPCAL\recept.mdb"
         yakhot_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\rpp_stock\yakhot.mdb"
         dir_csv = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\RPPCAL\医薬品マスター.csv"
-        stock_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\rpp_stock\stock.mdb"
+        stock_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\weltera_stock\stock.mdb"
         ' The list comes from Form6's stock database path. The local stock_mdb set above is used
         ' only for the kousin lookup.
         Dim cn As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)

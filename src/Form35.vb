@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 
 Public Class Form35
-    Public stock_mdb As String = (My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\rpp_stock\stock.mdb")
+    Public stock_mdb As String = (My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\weltera_stock\stock.mdb")
     Private Sub Form35_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Dim command As OleDbCommand
@@ -271,18 +271,18 @@ Public Class Form35
         amount = s_day
     End Function
     ''' <summary>
-    ''' Shows the MEDIS*.TXT path that sorts last under rpp_stock; the label stays unchanged when
+    ''' Shows the MEDIS*.TXT path that sorts last under weltera_stock; the label stays unchanged when
     ''' none is found.
     ''' </summary>
     Private Sub yakhot_file()
-        Dim str_path As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\rpp_stock\"
+        Dim str_path As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\weltera_stock\"
         ' GetFiles throws if the folder does not exist.
         Dim ary_fiile As String() = IO.Directory.GetFiles(str_path, "*", IO.SearchOption.AllDirectories)
         Dim hittest As String()
         Dim i4 As Integer = 0
         '指定した拡張子ファイルを捜す
         For i As Integer = 0 To ary_fiile.Length - 1
-            ' A path matches only when "MEDIS" follows right after rpp_stock\ and it ends in
+            ' A path matches only when "MEDIS" follows right after weltera_stock\ and it ends in
             ' ".TXT".
             If ary_fiile(i) Like str_path & "MEDIS*.TXT" Then
                 '該当したものの長さを１つ伸ばしてr条件に代入

@@ -105,7 +105,7 @@ Public Class Form37
             ' empty YAKSUB20 from dividing by zero.
             bar_count1 = Fix(4800 / DataGridView2.RowCount)
         End If
-        stock_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\rpp_stock\stock.mdb" 'mdbファイルのパス
+        stock_mdb = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\weltera_stock\stock.mdb" 'mdbファイルのパス
 
         Dim j As Integer
         Dim cout_d3 As Integer

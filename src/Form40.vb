@@ -59,7 +59,7 @@ Public Class Form40
         Form12.ProgressBar1.Value = 0
         'ini fileのパスを決める　形式を統一（下記以外の方法が思いつかなかった）
         documentPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments
-        documentPath += "\rpp_stock\stock.ini"
+        documentPath += "\weltera_stock\stock.ini"
         'ini fileから保存場所を呼び出し
         csv_folder = IniFileRead("RPP_stock", "csv_folder", "", documentPath)
         'ini fileに書かれていれば書かれた場所へ保存

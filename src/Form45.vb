@@ -12,7 +12,7 @@ Public Class Form45
     Public knp As String = "" '入出庫マイナス
     Public csv_folder As String = "" 'CSV保存先フォルダ
     Public csv_filename As String 'CSVファイル名
-    Public documentPath As String 'iniファイル名
+    Public documentPath As String = Form6.documentPath 'iniファイル名
     ''------------------------------------------------------------
     '''<summary>INIファイルから指定キーの内容を読込む。</summary>
     '''<param name="SecName">INIファイルのセクション名</param>
