@@ -85,6 +85,12 @@ CREATE TABLE yakhot (
     y1       TEXT
 );
 
+-- Wholesalers (問屋登録, Form9): id ("1", "2", ... in order of registration) and name.
+CREATE TABLE tonya (
+    id     TEXT,
+    t_name TEXT
+);
+
 -- One row, number '1'. shoki: '0' first start (opening stock screen), '1' normal, '2' opening
 -- stock saved as a draft (Form28 reopens). kousin_day: era date the stock amounts hold from, '' until the opening stock is
 -- registered (Form6 treats '' as "not yet"; a NULL would not read as a String). tana_day: '1'
