@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts the program here: puts stock.mdb (from src/stock.sql) and the receipt program's stand-in
-# data in place under $HOME when they are missing, then runs the built program under Mono.
+# data in place under $HOME when they are missing, starts the MEDIS server stand-in (reached
+# through http_proxy), then runs the built program under Mono.
 set -e
 root=$(cd "$(dirname "$0")" && pwd)
 data=$HOME/weltera_stock rpp=$HOME/RPPCAL
@@ -8,5 +9,7 @@ mkdir -p "$data" "$rpp"
 [ -f "$data/stock.mdb" ] || sqlite3 "$data/stock.mdb" < "$root/src/stock.sql"
 [ -f "$rpp/recept.mdb" ] || sqlite3 "$rpp/recept.mdb" < "$root/stubs/RPPCAL/recept.sql"
 for f in "$root"/stubs/RPPCAL/*.csv; do [ -f "$rpp/$(basename "$f")" ] || cp "$f" "$rpp/"; done
+mono "$root/stubs/medis/bin/Debug/net48/MedisServer.exe" "$root/stubs/medis/archives" 8081 &
+trap 'kill $!' EXIT
 cd "$root/src/bin/Debug/net48"
-LANG=ja_JP.UTF-8 MONO_IOMAP=all exec mono WindowsApplication1.exe
+http_proxy=http://127.0.0.1:8081/ LANG=ja_JP.UTF-8 MONO_IOMAP=all mono WindowsApplication1.exe

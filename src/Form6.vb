@@ -417,6 +417,7 @@ kousin_end:
                                       System.IO.SearchOption.AllDirectories)
 
         'ファイル名を逆順にソート
+        System.Array.Sort(files)
         System.Array.Reverse(files)
 
         If files.Length > 0 Then
@@ -920,6 +921,7 @@ documentPath)
                                       System.IO.SearchOption.AllDirectories)
 
             'ファイル名を逆順にソート
+            System.Array.Sort(files)
             System.Array.Reverse(files)
             Dim i As Integer = 1
 
