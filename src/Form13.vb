@@ -78,7 +78,7 @@ Public Class Form13
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView1.SelectedCells.Count > 0 Then
 
             ' Deletion goes ahead only when the code is absent from YAKSUB20.
             If yaksub20_ck() = "" Then

@@ -138,7 +138,7 @@ Public Class Form29
         Form6.Enabled = True
     End Sub
     Private Sub DataGridView3_DoubleClick(sender As Object, e As EventArgs) Handles DataGridView3.DoubleClick
-        If DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView3.SelectedCells.Count > 0 Then
             ' This form stays disabled while Form7 is open.
             Me.Enabled = False
             Form7.Show()
@@ -280,7 +280,7 @@ Public Class Form29
 
     End Function
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        If DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView3.SelectedCells.Count > 0 Then
             Me.Enabled = False
             Form7.Show()
         End If

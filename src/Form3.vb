@@ -213,7 +213,7 @@ Public Class Form3
     ''' </summary>
     Private Sub DataGridView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.DoubleClick
 
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 Then  '選択されているかを確認
+        If DataGridView1.SelectedCells.Count > 0 Then  '選択されているかを確認
 
             TextBox2.Text = ""
             TextBox3.Text = ""
@@ -758,7 +758,7 @@ Public Class Form3
     ''' Proceeds only when the code has no zaiko row. A failed lookup also counts as not registered.
     ''' </summary>
     Private Sub DataGridView3_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView3.DoubleClick
-        If DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 Then  '選択されているかを確認
+        If DataGridView3.SelectedCells.Count > 0 Then  '選択されているかを確認
 
             TextBox2.Text = ""
             TextBox3.Text = ""
@@ -912,7 +912,7 @@ Public Class Form3
 
         If CheckBox1.Checked = False Then
 
-            If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 Then  '選択されているかを確認
+            If DataGridView1.SelectedCells.Count > 0 Then  '選択されているかを確認
 
                 Me.Cursor = Cursors.WaitCursor
 
@@ -1024,7 +1024,7 @@ Public Class Form3
                 TextBox3.Focus()
             End If
         Else
-            If DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 Then  '選択されているかを確認
+            If DataGridView3.SelectedCells.Count > 0 Then  '選択されているかを確認
 
                 Dim knplus As String = ""
 
@@ -1256,7 +1256,7 @@ Public Class Form3
     ''' Enter key counterpart of the double-click load.
     ''' </summary>
     Private Sub DataGridView1_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 And e.KeyCode = Keys.Enter Then  '選択されているかを確認
+        If DataGridView1.SelectedCells.Count > 0 And e.KeyCode = Keys.Enter Then  '選択されているかを確認
 
             TextBox2.Text = ""
             TextBox3.Text = ""
@@ -1386,7 +1386,7 @@ Public Class Form3
     ''' sentei.
     ''' </summary>
     Private Sub DataGridView3_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView3.KeyDown
-        If DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 And e.KeyCode = Keys.Enter Then
+        If DataGridView3.SelectedCells.Count > 0 And e.KeyCode = Keys.Enter Then
             TextBox2.Text = ""
             TextBox3.Text = ""
             TextBox4.Text = ""
