@@ -1382,8 +1382,7 @@ Public Class Form3
     End Sub
 
     ''' <summary>
-    ''' Enter key counterpart of the double-click. Here the grid code is first passed through
-    ''' sentei.
+    ''' Enter key counterpart of the double-click.
     ''' </summary>
     Private Sub DataGridView3_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView3.KeyDown
         If DataGridView3.SelectedCells.Count > 0 And e.KeyCode = Keys.Enter Then
@@ -1398,7 +1397,7 @@ Public Class Form3
                 Dim Connection14 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Form6.stock_mdb)
                 Dim Command14 As OleDbCommand = Connection14.CreateCommand
                 Command14.CommandText = "SELECT yakname FROM zaiko WHERE knpplus=?"
-                Command14.Parameters.AddWithValue("?", sentei(DataGridView3.SelectedCells(0).Value))
+                Command14.Parameters.AddWithValue("?", DataGridView3.SelectedCells(0).Value.ToString())
 
                 Connection14.Open()
                 knplus = Command14.ExecuteScalar
@@ -1412,7 +1411,7 @@ Public Class Form3
 
                 Me.Cursor = Cursors.WaitCursor
 
-                knp = sentei(DataGridView3.SelectedCells(0).Value)
+                knp = DataGridView3.SelectedCells(0).Value
                 TextBox3.Enabled = True
                 Label5.Visible = True
                 Label6.Visible = True
