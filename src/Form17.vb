@@ -149,7 +149,7 @@ Public Class Form17
         ErrorProvider1.SetError(Button3, "")
 
         Dim ans As Long
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView1.SelectedCells.Count > 0 Then
             ans = MsgBox("削除してよろしいですか", MsgBoxStyle.YesNo, "JANコード削除")
             If ans = MsgBoxResult.Yes Then
                 Dim cn As New System.Data.OleDb.OleDbConnection( _
@@ -202,6 +202,8 @@ Public Class Form17
             "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Dim cm As System.Data.OleDb.OleDbCommand = cn.CreateCommand()
         Dim dt As DataTable = CType(DataGridView1.DataSource, DataTable)
+        ' The row being edited reaches the table only when its edit ends.
+        BindingContext(dt).EndCurrentEdit()
         For Each row As DataRow In dt.Rows
             Dim query As String = ""
 
