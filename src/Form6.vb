@@ -1639,7 +1639,7 @@ abc:
             If Form30.ProgressBar1.Value < 6000 Then
 
                 Form30.Label1.Text = "薬品名：" + DataGridView4.Rows(i).Cells(1).Value
-                Form30.ProgressBar1.Value = Form30.ProgressBar1.Value + d
+                Form30.ProgressBar1.Value = Math.Min(Form30.ProgressBar1.Value + d, 6000)
                 Application.DoEvents()
             End If
 
@@ -1812,7 +1812,7 @@ abc:
             If Form30.ProgressBar1.Value < 6000 Then
 
                 Form30.Label1.Text = "薬品名：" + DataGridView4.Rows(i).Cells(2).Value
-                Form30.ProgressBar1.Value = Form30.ProgressBar1.Value + d
+                Form30.ProgressBar1.Value = Math.Min(Form30.ProgressBar1.Value + d, 6000)
                 Application.DoEvents()
             End If
 
