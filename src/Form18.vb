@@ -136,6 +136,10 @@ Public Class Form18
         ' CInt sorts the text form code as a number, so "10" comes after "9".
         cmdSQL1.CommandText = "SELECT * FROM zaiko ORDER BY CInt(zaikei),yakname"
         AD.Fill(DT)
+        ' "fukyou" becomes column 13 of the bound table. The unbound grid columns added below get
+        ' indexes 14 and 15 only because this column is added first; it is added before binding,
+        ' as Mono's grid adds no column for one added to the table later.
+        DT.Columns.Add("fukyou")
         DataGridView1.DataSource = DT
         DataGridView1.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
         DT.Dispose() : AD.Dispose() : cmdSQL1.Dispose() : cn_1.Dispose()
@@ -223,10 +227,6 @@ Public Class Form18
         Form23.ProgressBar1.Value = 6000
         Application.DoEvents()
 
-        ' "fukyou" becomes column 13 of the bound table. The unbound grid columns added below get
-        ' indexes 14 and 15 only because this column is added first.
-        Dim dataTable10 As DataTable = DataGridView1.DataSource
-        dataTable10.Columns.Add("fukyou")
         DataGridView1.Columns(13).HeaderText = "剤型" : DataGridView1.Columns(13).Width = 55
         For h = 0 To DataGridView1.RowCount - 1
             If DataGridView1.Item(8, h).Value = "1" Then '内服
@@ -277,7 +277,7 @@ Public Class Form18
         ' For a saved draft, b_amount replaces the computed book stock and a_amount fills the
         ' counted stock, so the figures come back as they were saved.
         If Result_d = "1" Then
-            bar_count2 = CInt(3000 / DataGridView1.RowCount)
+            bar_count2 = Fix(3000 / DataGridView1.RowCount)
             For i = 0 To DataGridView1.RowCount - 1
                 Dim cn_k As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
                 Dim cm_k As OleDbCommand = cn_k.CreateCommand()
@@ -406,7 +406,7 @@ Public Class Form18
     ''' Expects s in yyyy/MM/dd form, as the date-to-string conversion gives here. Year 2020 gives
     ''' R02 and 2018 gives H30.
     ''' </summary>
-    Private Function hizuke_h(ByVal s As String) As String '20191030 H30/10/30 変換
+    Public Function hizuke_h(ByVal s As String) As String '20191030 H30/10/30 変換
         Dim year As String
         ' And binds tighter than Or, so this reads (year 2019 or later and month 5 or later) or
         ' year 2020 or later.
@@ -749,7 +749,7 @@ Public Class Form18
 
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Click
         ' Does nothing when no row is selected.
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView1.SelectedCells.Count > 0 Then
             Form19.Show()
             Form19.Label1.Text = DataGridView1.SelectedCells(1).Value
             Form19.Label3.Text = DataGridView1.SelectedCells(3).Value
@@ -1116,7 +1116,7 @@ count_2:
     End Function
 
     Private Sub Button8_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button8.Click
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView1.SelectedCells.Count > 0 Then
             ' Deletion is refused while the code is in YAKSUB20.
             If yaksub20_ck() = "" Then
                 Dim result As MsgBoxResult
