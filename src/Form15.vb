@@ -54,6 +54,8 @@ Partial Public Class Form15
             j_souryou = ""
             j_kosuu = ""
             j_sirecost = ""
+            ' A new scan drops a registration from Form16 that was never added with 決定.
+            sinki_jan_ck = 0
             '本部
             Me.Cursor = Cursors.WaitCursor
 
@@ -253,6 +255,7 @@ Partial Public Class Form15
                 j_souryou = ""
                 j_kosuu = ""
                 j_sirecost = ""
+                sinki_jan_ck = 0
                 '本部
                 Me.Cursor = Cursors.WaitCursor
 
@@ -578,8 +581,8 @@ Partial Public Class Form15
                 cn_Yakhot.Open()
                 cm_Yakhot.ExecuteNonQuery()
                 cn_Yakhot.Close()
-                ' The flag is cleared only on this path. A validation failure keeps it set for the
-                ' next press of Button2.
+                ' The flag is cleared here and by a new scan. A validation failure keeps it set for
+                ' the next press of Button2.
                 sinki_jan_ck = 0
             End If
             ' g_clear does not touch the count box, so it is set back to 1 here for the next scan.
@@ -684,7 +687,8 @@ Partial Public Class Form15
     End Sub
     '削除
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
-        If DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        ' SelectedRows: under Mono the cells of a full-row selection do not count as selected cells.
+        If DataGridView3.SelectedRows.Count > 0 Then
             If MsgBox("削除してよろしいですか", vbYesNo, "正包装入荷入力") = vbYes Then
                 ' With FullRowSelect and MultiSelect off, the current row is the selected one.
                 DataGridView3.Rows.RemoveAt(DataGridView3.CurrentRow.Index)   'カーソルの行を削除
@@ -1046,8 +1050,8 @@ Partial Public Class Form15
     End Function
 
     ''' <summary>
-    ''' Picks the MEDIS file with the highest path in sort order. At least one match must exist, or
-    ''' sdir stays Nothing and Array.Sort throws, which stops Load.
+    ''' Picks the MEDIS file with the highest path in sort order. With no match, dir_yakhot stays
+    ''' Nothing.
     ''' </summary>
     Private Sub yakhot_file()
         'ファイル選択
@@ -1060,7 +1064,8 @@ Partial Public Class Form15
         For i As Integer = 0 To flist.Length - 1
 
             ' In Like, "*" can also match "\", so matching files inside subfolders are kept too.
-            If flist(i) Like folder + "MEDIS*.TXT" Then  '条件にマッチしたfileであれば格納
+            ' Both sides in full-path form: under Mono GetFiles joins the folder and the name with "/".
+            If IO.Path.GetFullPath(flist(i)) Like IO.Path.GetFullPath(folder) + "MEDIS*.TXT" Then  '条件にマッチしたfileであれば格納
 
                 ReDim Preserve sdir(sdircnt)
                 sdir(sdircnt) = flist(i)  'sdir()に格納
@@ -1072,9 +1077,11 @@ Partial Public Class Form15
         Next
 
         ' Sorting uses the whole path, so subfolder names take part in the order.
-        Array.Sort(Of String)(sdir)  'sort
+        If sdir IsNot Nothing Then
+            Array.Sort(Of String)(sdir)  'sort
 
-        dir_yakhot = sdir(sdir.Length - 1) 'sdir()内の最後に格納されているpath取出し
+            dir_yakhot = sdir(sdir.Length - 1) 'sdir()内の最後に格納されているpath取出し
+        End If
 
     End Sub
 
