@@ -51,6 +51,7 @@ Public Class JanUpdateTests
     End Sub
 
     Public Shared Sub Current()
+        Harness.Answer("No")
         Harness.Start(Sub()
                           Dim menu As Form = Harness.FindForm("Form6")
                           Assert.Equal("2026年12月01日版", Harness.Ctl(Of Label)(menu, "Label2").Text)
