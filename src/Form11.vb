@@ -96,6 +96,7 @@ Public Class Form11
         ' form.
         cm1.CommandText = "SELECT * FROM zaiko ORDER BY CInt(zaikei),yakname"
         da1.Fill(dt1)
+        dt1.Columns.Add("fukyou")
         DataGridView1.DataSource = dt1
 
         DataGridView1.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
@@ -204,10 +205,8 @@ Public Class Form11
         '数量更新ここまで
 
         '分類チェック
-        Dim dtb As DataTable = CType(DataGridView1.DataSource, DataTable)
-        ' The table has columns 0–12 here, so the added column becomes index 13, which every later
+        ' fukyou, added to the table before it was bound, is column 13, which every later
         ' reference to column 13 relies on.
-        dtb.Columns.Add("fukyou")
         DataGridView1.Columns(13).HeaderText = "剤型"
         DataGridView1.Columns(13).Width = 55
 

@@ -290,11 +290,11 @@ Public Class Form40
             ' Any dispensing record in the chosen period means the item is not dead stock. An
             ' empty result or a failed query keeps the row.
             If stmday <> "" Then
-                DataGridView1.Rows.RemoveAt(i3)
+                CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(i3)
                 i4 = i4 - 1
             ElseIf zaiko_ck = 1 Then
                 If Val(DataGridView1(2, i3).Value) <= 0 Then
-                    DataGridView1.Rows.RemoveAt(i3)
+                    CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(i3)
                     i4 = i4 - 1
                 Else
 
