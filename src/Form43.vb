@@ -240,7 +240,7 @@ Public Class Form43
     Private Sub DataGridView1_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         ' With full-row selection, the second selected cell holds the category name. Only edit and
         ' delete modes copy it into the box.
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 And (RadioButton2.Checked = True Or RadioButton3.Checked = True) Then
+        If DataGridView1.SelectedCells.Count > 0 And (RadioButton2.Checked = True Or RadioButton3.Checked = True) Then
             ErrorProvider1.SetError(TextBox1, "")
             ErrorProvider1.SetError(DataGridView1, "")
             TextBox1.Text = DataGridView1.SelectedCells(1).Value

@@ -173,7 +173,7 @@ Public Class Form44
     Private Sub DataGridView3_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DataGridView3.CellClick
 
         Dim selectedCellCount As Integer
-        selectedCellCount = DataGridView3.GetCellCount(DataGridViewElementStates.Selected)
+        selectedCellCount = DataGridView3.SelectedCells.Count
 
         If selectedCellCount > 0 Then
 
@@ -208,7 +208,7 @@ Public Class Form44
 
 
         Dim selectedCellCount As Integer
-        selectedCellCount = DataGridView3.GetCellCount(DataGridViewElementStates.Selected)
+        selectedCellCount = DataGridView3.SelectedCells.Count
 
         If RadioButton1.Checked = True And selectedCellCount > 0 Then
 

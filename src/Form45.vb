@@ -381,7 +381,7 @@ Public Class Form45
 
     Private Sub DataGridView1_Click(sender As Object, e As System.EventArgs) Handles DataGridView1.Click
         ' If no cell is selected, the click leaves knp unchanged.
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView1.SelectedCells.Count > 0 Then
             knp = DataGridView1.SelectedCells(0).Value
         End If
     End Sub

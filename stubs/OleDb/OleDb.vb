@@ -106,7 +106,8 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         ' Opens the connection if it is closed and leaves it as it was, as DbDataAdapter does.
-        ' Columns take the type SQLite reports, text columns are String.
+        ' Columns take the type SQLite reports, text columns are String. Rows come in Unchanged, as
+        ' with AcceptChangesDuringFill.
         Public Function Fill(ByVal table As DataTable) As Integer
             Dim wasClosed As Boolean = command.Connection.Db Is Nothing
             If wasClosed Then command.Connection.Open()
@@ -122,6 +123,7 @@ Namespace Global.System.Data.OleDb
                             row(r.GetName(i)) = r.GetValue(i)
                         Next
                         table.Rows.Add(row)
+                        row.AcceptChanges()
                         n += 1
                     End While
                 End Using
