@@ -254,6 +254,8 @@ Public Class Form44
             dataTable.Rows(DataGridView3.CurrentRow.Index).Item("yakcost") = TextBox4.Text
             dataTable.Rows(DataGridView3.CurrentRow.Index).Item("s_cost") = TextBox5.Text
             dataTable.Rows(DataGridView3.CurrentRow.Index).Item("zaikei") = no_bunrui_bangou(ComboBox1.Text)
+            ' The grid may hold the current row in an edit; ending it makes the row Modified.
+            dataTable.Rows(DataGridView3.CurrentRow.Index).EndEdit()
 
             Call db_save()
 
@@ -492,6 +494,7 @@ Public Class Form44
         ' numeric rather than textual.
         oleDbCommand.CommandText = "SELECT * FROM zaiko WHERE CInt(zaikei) >=" & 50 & " AND CInt(zaikei) <=" & 98 & " ORDER BY CInt(zaikei),yakname"
         oleDbDataAdapter.Fill(dataTable)
+        dataTable.Columns.Add("fukyou")
         DataGridView3.DataSource = dataTable
         Me.DataGridView3.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         dataTable.Dispose()
@@ -535,7 +538,6 @@ Public Class Form44
 
 
         ''医薬分類設定
-        DirectCast(Me.DataGridView3.DataSource, System.Data.DataTable).Columns.Add("fukyou")
         ' The added fukyou column gets index 13 and exists only in memory; db_save never writes
         ' it. It is then shown first.
         DataGridView3.Columns(13).HeaderText = "分類"
