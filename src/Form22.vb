@@ -199,7 +199,7 @@ Public Class Form22
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         ' With no selection the form stays open and nothing is copied.
-        If DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView3.SelectedCells.Count > 0 Then
             Form21.DataGridView1.SelectedCells(0).Value = DataGridView3.SelectedCells(0).Value
             Form21.DataGridView1.SelectedCells(1).Value = StrConv(DataGridView3.SelectedCells(1).Value, VbStrConv.Narrow)
             Form21.DataGridView1.SelectedCells(3).Value = DataGridView3.SelectedCells(2).Value

@@ -56,10 +56,8 @@ Public Class CsvImportTests
                           Dim s As Form = Harness.WaitForm("Form22")
                           Harness.Ctl(Of TextBox)(s, "TextBox1").Text = "ｺﾊﾙﾝ"
                           Harness.Click(s, "Button1")
-                          ' Form22's double-click on the found row (under Mono 決定 sees no selected cells).
-                          Dim found As DataGridView = Harness.Ctl(Of DataGridView)(s, "DataGridView3")
-                          found.Rows(0).Selected = True
-                          s.GetType().GetMethod("DataGridView3_DoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s, New Object() {found, EventArgs.Empty})
+                          Harness.Ctl(Of DataGridView)(s, "DataGridView3").Rows(0).Selected = True
+                          Harness.Click(s, "Button2")
                           Harness.WaitFor(Function() f.Enabled, "Form21 enabled")
                           Assert.Equal("620001606", g.Item(0, 2).Value)
                           Assert.Equal("30", g.Item(2, 2).Value)

@@ -15,6 +15,7 @@ Public Class Harness
     Private Shared scenario As Action
     Private Shared waitForMenu As Boolean
     Private Shared menuShown As Boolean
+    Private Shared ran As Boolean
 
     Private Shared Function FindRoot() As String
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
@@ -122,6 +123,7 @@ Public Class Harness
         Catch ex As Exception
             Fail(ex)
         End Try
+        If scenario IsNot Nothing AndAlso Not ran Then Fail(New Exception("the program ended before the scenario ran"))
         Environment.Exit(0)
     End Sub
 
@@ -167,6 +169,7 @@ Public Class Harness
         Catch ex As Exception
             Fail(ex)
         End Try
+        ran = True
         Console.Out.Flush()
         Environment.Exit(0)
     End Sub
