@@ -107,7 +107,7 @@ Public Class Form6
     Public getumatu, tukihajime, sentukihajime As String
     ''' <summary>
     ''' Nothing in this form changes count or count1 after initialisation. Load waits for count to
-    ''' become 1 or 2, and disposes the form when count1 is 99.
+    ''' become 1 or 2, and ends the program when count is 1 or count1 is 99.
     ''' </summary>
     Public count As Integer = 0
     Public count1 As Integer = 0
@@ -237,8 +237,8 @@ documentPath)
         connection0.Close()
 ab:
         Dim datetemp As String = ""
-        ' kousin.shoki in row 1 selects the startup path: "0" opens Form37, "1" does the normal
-        ' monthly check, "2" opens Form28 and waits.
+        ' kousin.shoki in row 1 selects the startup path: "0" asks Form36 first, "1" does the
+        ' normal monthly check, "2" opens Form28 and waits.
         Dim connection2 As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & stock_mdb)
         Dim command2 As OleDbCommand = connection2.CreateCommand
         command2.CommandText = "SELECT shoki FROM kousin WHERE number = '1'"
@@ -247,8 +247,11 @@ ab:
         connection2.Close()
 
         If datetemp = "0" Then
-
-            Form37.Show()
+            ' Form36 leaves its answer in count1: 2 registers every drug at zero through Form37,
+            ' 1 opens Form28 as shoki "2" does, 99 (closed) ends the program below.
+            Form36.ShowDialog()
+            If count1 = 2 Then Form37.Show()
+            If count1 = 1 Then GoTo shoki_hand
 
         ElseIf datetemp = "1" Then
             Dim business_end As Integer = 0
@@ -354,7 +357,7 @@ ab:
             Me.Cursor = Cursors.Default
 
         ElseIf datetemp = "2" Then
-
+shoki_hand:
             Form28.Show()
 
             ' Busy wait that keeps the UI responsive while Form28 is open. The loop ends only when
@@ -381,7 +384,7 @@ ab:
             Me.Button12.Enabled = False
 
             If count = 1 Then
-                Me.Dispose()
+                End
             End If
         End If
 kousin_end:
@@ -407,7 +410,7 @@ kousin_end:
         End If
 
         If count1 = 99 Then
-            Me.Dispose()
+            End
         End If
 
         ' Searches subfolders too. Entry 0 after the reverse is taken as the newest JAN data file.
@@ -1518,8 +1521,8 @@ abc:
         Form30.ProgressBar1.Maximum = 6000
         Form30.Text = "選定療養対応"
         Form30.Label1.Text = ""
-        ' Progress step truncated to 2 decimals. For example, 1200 rows give 5.
-        Dim d As Double = Math.Truncate((6000 / DataGridView4.RowCount) * 100) / 100
+        ' Progress step in whole units, so that the rows never pass 6000. For example, 1200 rows give 5.
+        Dim d As Double = Fix(6000 / DataGridView4.RowCount)
         Dim sentei_knp As String = ""
         Dim s_sentei_knp As String = ""
 
@@ -1781,7 +1784,7 @@ abc:
         Form30.ProgressBar1.Maximum = 6000
         Form30.Text = "薬価更新"
         Form30.Label1.Text = ""
-        Dim d As Double = Math.Truncate((6000 / DataGridView4.RowCount) * 100) / 100
+        Dim d As Double = Fix(6000 / DataGridView4.RowCount)
         Dim taiou As String = ""
 
         For i As Integer = 0 To DataGridView4.RowCount - 1
