@@ -567,11 +567,11 @@ Public Class Form28
         result = MsgBox("画面を閉じますか？", MsgBoxStyle.YesNo, "薬品登録")
         If result = MsgBoxResult.No Then Exit Sub
         Me.Close()
-        ' Form6.count = 1 records that the screen was closed through this button.
-        Form6.count = 1
     End Sub
 
     Private Sub Form28_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Closed by 終了 or its close box: Form6, waiting for count, ends the program.
+        Form6.count = 1
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -599,13 +599,15 @@ Public Class Form28
     ''' </summary>
     Private Sub DataGridView3_CellValueChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView3.CellValueChanged
         If db3_ck = 1 Then Exit Sub
+        ' Its own write to the date must not call it again: Mono raises the event for an equal value.
+        db3_ck = 1
         If Me.DataGridView3.SelectedCells(2).Value <> "" Then
             Me.DataGridView3.SelectedCells(9).Value = hizuke_h(Me.DateTimePicker2.Value)
 
         ElseIf Me.DataGridView3.SelectedCells(2).Value = "" Then
             Me.DataGridView3.SelectedCells(9).Value = ""
         End If
-
+        db3_ck = 0
 
     End Sub
 
@@ -1262,7 +1264,7 @@ a:
     ''' not touched.
     ''' </summary>
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
-        If Me.DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If Me.DataGridView3.SelectedCells.Count > 0 Then
             Dim find As String = ""
             find = yaksub20_ck()
             If find = "" Then
