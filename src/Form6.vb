@@ -1523,8 +1523,8 @@ abc:
         Form30.ProgressBar1.Maximum = 6000
         Form30.Text = "選定療養対応"
         Form30.Label1.Text = ""
-        ' Progress step in whole units, so that the rows never pass 6000. For example, 1200 rows give 5.
-        Dim d As Double = Fix(6000 / DataGridView4.RowCount)
+        ' Progress step truncated to 2 decimals. For example, 1200 rows give 5.
+        Dim d As Double = Math.Truncate((6000 / DataGridView4.RowCount) * 100) / 100
         Dim sentei_knp As String = ""
         Dim s_sentei_knp As String = ""
 
@@ -1786,7 +1786,7 @@ abc:
         Form30.ProgressBar1.Maximum = 6000
         Form30.Text = "薬価更新"
         Form30.Label1.Text = ""
-        Dim d As Double = Fix(6000 / DataGridView4.RowCount)
+        Dim d As Double = Math.Truncate((6000 / DataGridView4.RowCount) * 100) / 100
         Dim taiou As String = ""
 
         For i As Integer = 0 To DataGridView4.RowCount - 1

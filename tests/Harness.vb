@@ -104,9 +104,10 @@ Public Class Harness
         If String.IsNullOrEmpty(psi.EnvironmentVariables("DISPLAY")) Then psi.EnvironmentVariables("DISPLAY") = ":99"
         Using p As Process = Process.Start(psi)
             Dim err As Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
-            Dim out As String = p.StandardOutput.ReadToEnd()
+            Dim std As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync()
             If Not p.WaitForExit(180000) Then p.Kill()
-            out &= err.Result
+            p.WaitForExit()
+            Dim out As String = std.Result & err.Result
             Assert.True(p.HasExited AndAlso p.ExitCode = expectExit, name & " exited " & If(p.HasExited, p.ExitCode.ToString(), "never") & ":" & vbLf & out)
             Return out
         End Using
