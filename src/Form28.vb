@@ -1079,7 +1079,7 @@ Handles DataGridView3.EditingControlShowing
     ''' DataGridView3 row. Both grids must have a selection.
     ''' </summary>
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
-        If Me.DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 And Me.DataGridView4.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If Me.DataGridView3.SelectedCells.Count > 0 And Me.DataGridView4.SelectedCells.Count > 0 Then
             Me.DataGridView3.SelectedCells(2).Value = Me.DataGridView4.SelectedCells(2).Value
             Me.DataGridView3.SelectedCells(9).Value = Me.DataGridView4.SelectedCells(7).Value
         End If

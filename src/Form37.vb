@@ -1041,7 +1041,7 @@ ck:
 
         ' Copies count and date from the selected import row onto the selected registered row;
         ' both grids need a selection.
-        If DataGridView3.GetCellCount(DataGridViewElementStates.Selected) > 0 And DataGridView4.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView3.SelectedCells.Count > 0 And DataGridView4.SelectedCells.Count > 0 Then
             DataGridView3.SelectedCells(2).Value = DataGridView4.SelectedCells(2).Value
             DataGridView3.SelectedCells(9).Value = DataGridView4.SelectedCells(7).Value
         End If
