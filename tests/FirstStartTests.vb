@@ -1,4 +1,3 @@
-Imports System.Reflection
 
 ''' <summary>
 ''' The first start on a fresh database (kousin shoki '0'): Form36's question, Form37's registration
@@ -22,12 +21,12 @@ Public Class FirstStartTests
     End Sub
 
     Public Shared Sub AllAtZero()
-        OnForm("Form36", Sub(f) Harness.Click(f, "Button2"))
+        Harness.OnForm("Form36", Sub(f) Harness.Click(f, "Button2"))
         Harness.Start(Sub() Assert.True(Harness.FindForm("Form6").Visible))
     End Sub
 
     Public Shared Sub NormalStart()
-        OnForm("Form36", Sub(f) Throw New Exception("Form36 asked again"))
+        Harness.OnForm("Form36", Sub(f) Throw New Exception("Form36 asked again"))
         Harness.Answer("No")
         Harness.Start(Sub() Assert.True(Harness.FindForm("Form6").Visible))
     End Sub
@@ -50,8 +49,8 @@ Public Class FirstStartTests
 
     ''' <summary>いいえ; counts typed, a non-numeric one refused, 一時保存, then 終了 ends the program.</summary>
     Public Shared Sub SaveThenQuit()
-        OnForm("Form36", Sub(f) Harness.Click(f, "Button1"))
-        OnForm("Form28", Sub(f)
+        Harness.OnForm("Form36", Sub(f) Harness.Click(f, "Button1"))
+        Harness.OnForm("Form28", Sub(f)
                              Dim g As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView3")
                              Type(g, 0, "5")
                              Type(g, 1, "1.2.3")
@@ -65,18 +64,18 @@ Public Class FirstStartTests
                              Harness.Answer("Yes")
                              Harness.Click(f, "Button2")
                          End Sub)
-        OnForm("the program to end", Nothing)
+        Harness.OnForm("the program to end", Nothing)
         Harness.Start(Sub() Throw New Exception("the menu came up"))
     End Sub
 
     ''' <summary>shoki '2': Form28 comes back with the saved counts; its close box ends the program.</summary>
     Public Shared Sub ReopenThenClose()
-        OnForm("Form28", Sub(f)
+        Harness.OnForm("Form28", Sub(f)
                              Dim g As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView3")
                              Assert.Equal("5,1.5,,,,,,", Counts(g))
                              f.Close()
                          End Sub)
-        OnForm("the program to end", Nothing)
+        Harness.OnForm("the program to end", Nothing)
         Harness.Start(Sub() Throw New Exception("the menu came up"))
     End Sub
 
@@ -103,8 +102,8 @@ Public Class FirstStartTests
     Public Shared Sub Register()
         Dim csv As String = Path.Combine(Harness.Home, "zaiko.csv")
         File.WriteAllLines(csv, {"1,620001101,サクラミン錠5mg,12", "2,620001606,コハルン錠2mg,7", "3,999999999,テスト薬,2"}, Text.Encoding.GetEncoding("Shift-JIS"))
-        OnForm("Form36", Sub(f) Harness.Click(f, "Button1"))
-        OnForm("Form28", Sub(f)
+        Harness.OnForm("Form36", Sub(f) Harness.Click(f, "Button1"))
+        Harness.OnForm("Form28", Sub(f)
                              Dim g As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView3")
                              Type(g, 0, "5")
                              Harness.Answer("Yes")
@@ -117,13 +116,13 @@ Public Class FirstStartTests
                              Harness.Click(f, "Button7")
                              Assert.Equal("620001303", g.SelectedRows(0).Cells(0).Value)
 
-                             ChooseFile(csv)
-                             OnForm("Form27", Sub(f27) Harness.Click(f27, "Button2"))
+                             Harness.ChooseFile(csv)
+                             Harness.OnForm("Form27", Sub(f27) Harness.Click(f27, "Button2"))
                              Harness.Click(f, "Button5")
                              Assert.True(f.Enabled)
                              Assert.Equal(8, g.RowCount)
-                             ChooseFile(csv)
-                             OnForm("Form27", Sub(f27)
+                             Harness.ChooseFile(csv)
+                             Harness.OnForm("Form27", Sub(f27)
                                                   Assert.Equal("コハルン錠2mg", Harness.Ctl(Of DataGridView)(f27, "DataGridView1")(2, 1).Value)
                                                   Harness.Ctl(Of NumericUpDown)(f27, "NumericUpDown1").Value = 1
                                                   Harness.Ctl(Of NumericUpDown)(f27, "NumericUpDown2").Value = 2
@@ -163,52 +162,9 @@ Public Class FirstStartTests
     End Sub
 
     Public Shared Sub CloseForm36()
-        OnForm("Form36", Sub(f) f.Close())
-        OnForm("the program to end", Nothing)
+        Harness.OnForm("Form36", Sub(f) f.Close())
+        Harness.OnForm("the program to end", Nothing)
         Harness.Start(Sub() Throw New Exception("the menu came up"))
-    End Sub
-
-    ' --- Driving the windows of the start, which Form6's Load waits on before the menu is up ---
-
-    Private Shared ReadOnly steps As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
-    Private Shared polling As Boolean
-
-    ''' <summary>
-    ''' Queues an action for when the named form (or form type) is up: shown, its Load ended, and
-    ''' enabled. Each step runs from a timer of its own, one after the other, so the windows that
-    ''' wait beneath it go on once it returns; steps queued inside an action run inside it (they
-    ''' answer the windows it opens). A step not reached within 60 seconds fails the run (a step
-    ''' for no form waits for the program to end).
-    ''' </summary>
-    Private Shared Sub OnForm(ByVal name As String, ByVal action As Action(Of Form))
-        steps.Enqueue(New KeyValuePair(Of String, Action(Of Form))(name, action))
-        If Not polling Then NextStep()
-    End Sub
-
-    Private Shared Sub NextStep()
-        If steps.Count = 0 Then Return
-        polling = True
-        Dim s As KeyValuePair(Of String, Action(Of Form)) = steps.Peek()
-        Dim until As Date = Now.AddSeconds(60)
-        Dim shown As FieldInfo = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) (x.Name = s.Key OrElse x.GetType().Name = s.Key) AndAlso x.Visible AndAlso x.Enabled AndAlso CBool(shown.GetValue(x)))
-                               If f Is Nothing AndAlso Now < until Then Return
-                               t.Stop()
-                               steps.Dequeue()
-                               polling = False
-                               Try
-                                   If f Is Nothing Then Throw New TimeoutException("waited for " & s.Key)
-                                   s.Value.Invoke(f)
-                               Catch ex As Exception
-                                   Console.WriteLine("FAILED: " & ex.ToString() & vbLf & "Messages: " & String.Join(" | ", Harness.Messages))
-                                   Console.Out.Flush()
-                                   Environment.Exit(1)
-                               End Try
-                               If Not polling Then NextStep()
-                           End Sub
-        t.Start()
     End Sub
 
     ''' <summary>Types a count into the grid's count cell of the row, as in the cell's editor.</summary>
@@ -223,15 +179,5 @@ Public Class FirstStartTests
     Private Shared Function Counts(ByVal g As DataGridView) As String
         Return String.Join(",", g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(2).Value))
     End Function
-
-    ''' <summary>Answers the next file dialog (Mono's own) with the path.</summary>
-    Private Shared Sub ChooseFile(ByVal path As String)
-        OnForm("DialogForm", Sub(d)
-                                 Dim dialog As Object = d.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
-                                 Dim field As Func(Of String, Object) = Function(n) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
-                                 DirectCast(field("fileNameComboBox"), ComboBox).Text = path
-                                 DirectCast(field("openSaveButton"), Button).PerformClick()
-                             End Sub)
-    End Sub
 
 End Class

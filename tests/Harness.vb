@@ -188,6 +188,55 @@ Public Class Harness
         Next
     End Sub
 
+    Private Shared ReadOnly steps As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
+    Private Shared polling As Boolean
+
+    ''' <summary>
+    ''' Queues an action for when the named form (or form type) is up: shown, its Load ended, and
+    ''' enabled. Each step runs from a timer of its own, one after the other, so the windows that
+    ''' wait beneath it go on once it returns; steps queued inside an action run inside it (they
+    ''' answer the windows it opens). A step not reached within 60 seconds fails the run (a step
+    ''' for no form waits for the program to end).
+    ''' </summary>
+    Public Shared Sub OnForm(ByVal name As String, ByVal action As Action(Of Form))
+        steps.Enqueue(New KeyValuePair(Of String, Action(Of Form))(name, action))
+        If Not polling Then NextStep()
+    End Sub
+
+    Private Shared Sub NextStep()
+        If steps.Count = 0 Then Return
+        polling = True
+        Dim s As KeyValuePair(Of String, Action(Of Form)) = steps.Peek()
+        Dim until As Date = Now.AddSeconds(60)
+        Dim shown As FieldInfo = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) (x.Name = s.Key OrElse x.GetType().Name = s.Key) AndAlso x.Visible AndAlso x.Enabled AndAlso CBool(shown.GetValue(x)))
+                               If f Is Nothing AndAlso Now < until Then Return
+                               t.Stop()
+                               steps.Dequeue()
+                               polling = False
+                               Try
+                                   If f Is Nothing Then Throw New TimeoutException("waited for " & s.Key)
+                                   s.Value.Invoke(f)
+                               Catch ex As Exception
+                                   Fail(ex)
+                               End Try
+                               If Not polling Then NextStep()
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Answers the next file dialog (Mono's own) with the path.</summary>
+    Public Shared Sub ChooseFile(ByVal path As String)
+        OnForm("DialogForm", Sub(d)
+                                 Dim dialog As Object = d.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
+                                 Dim field As Func(Of String, Object) = Function(n) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+                                 DirectCast(field("fileNameComboBox"), ComboBox).Text = path
+                                 DirectCast(field("openSaveButton"), Button).PerformClick()
+                             End Sub)
+    End Sub
+
     ''' <summary>Queues the answers to the next message boxes: "Yes", "No" or "OK".</summary>
     Public Shared Sub Answer(ByVal ParamArray buttons() As String)
         For Each b As String In buttons

@@ -159,16 +159,9 @@ Public Class MonthlyTests
         MonthlyStart(Sub(f) f.Close())
     End Sub
 
-    ' Form38 opens during the menu's Load, before the scenario body can run: a timer answers it.
+    ' Form38 opens during the menu's Load, before the scenario body can run.
     Private Shared Sub MonthlyStart(ByVal answer As Action(Of Form))
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim f As Form = Harness.FindForm("Form38")
-                               If f Is Nothing OrElse Not f.Visible Then Return
-                               t.Stop()
-                               answer(f)
-                           End Sub
-        t.Start()
+        Harness.OnForm("Form38", answer)
         Harness.Answer("No")
         Harness.Start(Sub()
                           Assert.Equal({"YAKSUB20の薬品データを取込みますか"}, Harness.Messages)

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text
 Imports WindowsApplication1
 
@@ -93,31 +92,6 @@ Public Class StocktakingTests
                       End Sub)
     End Sub
 
-    ''' <summary>
-    ''' Once the window that find gives is shown, runs act on it from a timer: for windows shown
-    ''' while the click that showed them is still running.
-    ''' </summary>
-    Private Shared Sub WhenShown(ByVal find As Func(Of Form), ByVal act As Action(Of Form))
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim w As Form = find()
-                               If w Is Nothing OrElse Not w.Visible Then Return
-                               t.Stop()
-                               act(w)
-                           End Sub
-        t.Start()
-    End Sub
-
-    ''' <summary>Chooses a file in Form18's open dialog, as typing its path and 開く would.</summary>
-    Private Shared Sub ChooseFile(ByVal f As Form, ByVal file As String)
-        Dim d As Object = f.GetType().GetProperty("OpenFileDialog1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-        Dim field = Function(name As String) GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
-        WhenShown(Function() field("form"), Sub(w)
-                                                DirectCast(field("fileNameComboBox"), ComboBox).Text = file
-                                                DirectCast(field("openSaveButton"), Button).PerformClick()
-                                            End Sub)
-    End Sub
-
     <Fact>
     Public Sub CsvImport()
         Dim home As String = NewData()
@@ -132,15 +106,15 @@ Public Class StocktakingTests
                           Dim f As Form = Open()
                           Dim file As String = Path.Combine(Harness.Home, "tana.csv")
                           ' Closing Form31 abandons the import.
-                          ChooseFile(f, file)
-                          WhenShown(Function() Harness.FindForm("Form31"), Sub(w) Harness.Click(w, "Button2"))
+                          Harness.ChooseFile(file)
+                          Harness.OnForm("Form31", Sub(w) Harness.Click(w, "Button2"))
                           Harness.Click(f, "Button6")
                           Assert.True(f.Enabled)
                           Assert.Equal("152  ", Row(f, "620001101"))
                           ' Fields 1, 2 and 3 chosen in Form31; counts are dated by the CSV's date.
                           Harness.Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = Today.AddDays(-5)
-                          ChooseFile(f, file)
-                          WhenShown(Function() Harness.FindForm("Form31"), Sub(w)
+                          Harness.ChooseFile(file)
+                          Harness.OnForm("Form31", Sub(w)
                                                                                Dim g As DataGridView = Harness.Ctl(Of DataGridView)(w, "DataGridView1")
                                                                                Assert.Equal("1", g.Columns(1).HeaderText)
                                                                                Assert.Equal("基金コード", g.Rows(0).Cells(1).Value)
