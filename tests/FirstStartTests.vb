@@ -1,4 +1,3 @@
-
 ''' <summary>
 ''' The first start on a fresh database (kousin shoki '0'): Form36's question, Form37's registration
 ''' at zero, Form28's registration by hand with Form27, and the ends of the first start.
