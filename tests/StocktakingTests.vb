@@ -176,7 +176,7 @@ Public Class StocktakingTests
     ''' uncounted, and ミドリノール, registered tomorrow, counted 8 against 10 five days ago.
     ''' </summary>
     <Fact>
-    Public Sub Finalize()
+    Public Sub ConfirmAppliesTheCounts()
         Dim home As String = NewData()
         Harness.Sql(Db(home), "UPDATE kousin SET tana_day = '1'")
         Harness.Sql(Db(home), "UPDATE zaiko SET z_day = ? WHERE knpplus = '620001202'", Harness.Era(Today.AddDays(1)))
