@@ -1519,43 +1519,4 @@ Public Class Form3
 
     End Sub
 
-    ''' <summary>
-    ''' Returns column 2 of the first row whose column 40 equals knp, or "0" when none does. The
-    ''' whole file is read per call.
-    ''' </summary>
-    Private Function sentei(ByVal knp As String) As String
-
-        Dim knp_plus As String = "0"
-        Dim sr As New System.IO.StreamReader(dir_csv, System.Text.Encoding.GetEncoding("Shift-JIS"))
-
-        ' 最後まで読み込む
-        Dim line1 As String = sr.ReadLine
-        Do While Not IsNothing(line1)
-
-            ' 行の文字列を , で分割する
-            Dim data1 As String() = line1.Split(CChar(","))
-
-            Dim knp_plus1 As String = data1(2)
-            knp_plus1 = knp_plus1.Replace("""", "")
-
-            Dim knp_plus2 As String = data1(40)
-            knp_plus2 = knp_plus2.Replace("""", "")
-
-            If knp = knp_plus2 Then
-
-                knp_plus = knp_plus1
-
-                Exit Do
-
-            End If
-
-            line1 = sr.ReadLine
-        Loop
-
-        sr.Close()
-
-        Return knp_plus
-
-    End Function
-
 End Class
