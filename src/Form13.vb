@@ -110,7 +110,7 @@ Public Class Form13
                     For yakrow As Integer = 0 To yakcount - 1
                         ' Only the first grid row with the same code is removed.
                         If DataGridView1(0, yakrow).Value = DataGridView1.SelectedCells(0).Value Then
-                            DataGridView1.Rows.RemoveAt(yakrow)
+                            CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(yakrow)
                             Exit For
                         End If
                     Next

@@ -134,6 +134,10 @@ Partial Public Class Form15
             ' get no limit date.
             If j_yakname <> "" Then
                 Button2.Focus()
+            ElseIf dir_yakhot Is Nothing Then
+                ' No MEDIS file before the first JAN update: the code is one found nowhere.
+                Me.Enabled = False
+                Form16.Show()
             Else
                 Dim reader As New StreamReader(dir_yakhot, System.Text.Encoding.GetEncoding("Shift-JIS"))
                 Dim itemString As String = reader.ReadLine()  '1行目はタイトル
@@ -323,6 +327,10 @@ Partial Public Class Form15
                 End If
                 If j_yakname <> "" Then
                     Button2.Focus()
+                ElseIf dir_yakhot Is Nothing Then
+                    ' No MEDIS file before the first JAN update: the code is one found nowhere.
+                    Me.Enabled = False
+                    Form16.Show()
                 Else
                     Dim reader As New StreamReader(dir_yakhot, System.Text.Encoding.GetEncoding("Shift-JIS"))
                     Dim itemString As String = reader.ReadLine()  '1行目はタイトル

@@ -175,7 +175,7 @@ Public Class Form17
                 ' Only the first grid row with the deleted code is removed.
                 For i As Integer = 0 To DataGridView1.RowCount - 1 Step 1
                     If DataGridView1(0, i).Value = DataGridView1.SelectedCells(0).Value Then
-                        DataGridView1.Rows.RemoveAt(i)
+                        CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(i)
                         Exit For
                     End If
                 Next

@@ -457,6 +457,7 @@ Public Class Form18
             tk2 = Replace(TextBox1.Text, "-", "ｰ")
             Do While kensaku_gyou < DataGridView1.RowCount
                 If DataGridView1.Item(1, kensaku_gyou).Value Like "*" & tk & "*" Or DataGridView1.Item(1, kensaku_gyou).Value Like "*" & tk2 & "*" Then
+                    DataGridView1.ClearSelection()
                     DataGridView1.Rows(kensaku_gyou).Selected = True
                     DataGridView1.FirstDisplayedScrollingRowIndex = kensaku_gyou
                     kensaku_gyou += 1
@@ -1129,7 +1130,7 @@ count_2:
                     cn_d.Open()
                     cm_d.ExecuteNonQuery()   '更新処理実行
                     cn_d.Close()
-                    DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
+                    CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(DataGridView1.CurrentRow.Index)
                 End If
             Else
                 MessageBox.Show("YAKSUB20に登録されています" & vbCrLf & _

@@ -29,6 +29,9 @@ Public Class Form21
         Dim meisai As String = objFile.ReadLine()
         Do Until IsNothing(meisai)
             Dim ss() As String = meisai.Replace("""", "").Split(",")
+            meisai = objFile.ReadLine()
+            ' A line without the columns asked for is left out.
+            If Math.Max(Val(TextBox2.Text), Math.Max(Val(TextBox3.Text), Val(TextBox4.Text))) >= ss.Length Then Continue Do
             Dim i As Integer = DataGridView1.Rows.Add(ss(Val(TextBox2.Text)), ss(Val(TextBox3.Text)), ss(Val(TextBox4.Text)))
             DataGridView1.Item(7, i).Value = hizuke_h(DateTimePicker1.Value)
             Dim m() As String = master(ss(Val(TextBox2.Text)))
@@ -55,7 +58,6 @@ Public Class Form21
                     Case Else : DataGridView1.Item(6, i).Value = "他"
                 End Select
             End If
-            meisai = objFile.ReadLine()
         Loop
         objFile.Close()
     End Sub

@@ -177,7 +177,8 @@ Public Class Form22
         Else
             Form21.DataGridView1.SelectedCells(6).Value = "他"
         End If
-        Me.Close()
+        ' Closes once the double-click has been handled: the grid still uses itself after the event.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
     End Sub
 
     ''' <summary>

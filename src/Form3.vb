@@ -1257,6 +1257,8 @@ Public Class Form3
     ''' </summary>
     Private Sub DataGridView1_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
         If DataGridView1.SelectedCells.Count > 0 And e.KeyCode = Keys.Enter Then  '選択されているかを確認
+            ' The grid must not move to the next row: 保存 books the selected one.
+            e.Handled = True
 
             TextBox2.Text = ""
             TextBox3.Text = ""
@@ -1386,6 +1388,8 @@ Public Class Form3
     ''' </summary>
     Private Sub DataGridView3_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView3.KeyDown
         If DataGridView3.SelectedCells.Count > 0 And e.KeyCode = Keys.Enter Then
+            ' The grid must not move to the next row: 保存 books the selected one.
+            e.Handled = True
             TextBox2.Text = ""
             TextBox3.Text = ""
             TextBox4.Text = ""

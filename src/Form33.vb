@@ -28,8 +28,9 @@ Public Class Form33
         Dim meisai As String = objFile.ReadLine()
         Do Until IsNothing(meisai)
             Dim ss() As String = meisai.Replace("""", "").Split(",")
-            ' A price that is not a number (a heading, for one) is not written.
-            If Decimal.TryParse(ss(c), d) Then
+            ' A price that is not a number (a heading, for one) or a line without the columns is not
+            ' written.
+            If Math.Max(k, c) < ss.Length AndAlso Decimal.TryParse(ss(c), d) Then
                 cm.Parameters.Clear()
                 cm.Parameters.AddWithValue("@s_cost", Trim(ss(c)))
                 cm.Parameters.AddWithValue("@knpplus", ss(k))

@@ -432,7 +432,8 @@ p:
         If DataGridView4.RowCount > 0 Then
             bar_count3 = Fix(300 / DataGridView4.RowCount)
         End If
-        If DataGridView4.RowCount > 0 Then
+        ' Before the first JAN update there is no MEDIS file: yakhot is left as it is.
+        If DataGridView4.RowCount > 0 AndAlso IO.File.Exists(Form6.dir_yakhot) Then
             Dim oleDbConnectionstock_hot As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & _
  "Data Source=" & Form6.stock_mdb)
             Dim cmdstock_hot As System.Data.OleDb.OleDbCommand = oleDbConnectionstock_hot.CreateCommand()

@@ -16,6 +16,7 @@ Namespace Global.System.Data.OleDb
         Shared Sub New()
             SqliteFunction.RegisterFunction(GetType(ValFunction))
             SqliteFunction.RegisterFunction(GetType(CIntFunction))
+            SqliteFunction.RegisterFunction(GetType(LikeFunction))
         End Sub
 
         ' "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=<path>"; the path may use backslashes.
@@ -183,6 +184,22 @@ Namespace Global.System.Data.OleDb
         Public Overrides Function Invoke(ByVal args() As Object) As Object
             If IsDBNull(args(0)) Then Return DBNull.Value
             Return CInt(Conversion.Val(CStr(args(0))))
+        End Function
+    End Class
+
+    ' Jet's LIKE with the Japanese sort order: case, full/half width and hiragana/katakana do not
+    ' count. SQLite calls like(pattern, text) for "text LIKE pattern"; % and _ are the wildcards.
+    <SqliteFunction(Name:="like", Arguments:=2, FuncType:=FunctionType.Scalar)>
+    Friend Class LikeFunction
+        Inherits SqliteFunction
+        Public Overrides Function Invoke(ByVal args() As Object) As Object
+            If IsDBNull(args(0)) OrElse IsDBNull(args(1)) Then Return DBNull.Value
+            Dim pattern As String = Regex.Replace(CStr(args(0)), "[^%_]+", Function(m) Regex.Escape(Fold(m.Value))).Replace("%", ".*").Replace("_", ".")
+            Return If(Regex.IsMatch(Fold(CStr(args(1))), "^" & pattern & "$", RegexOptions.Singleline), 1, 0)
+        End Function
+
+        Private Shared Function Fold(ByVal s As String) As String
+            Return UCase(StrConv(s, VbStrConv.Wide Or VbStrConv.Katakana))
         End Function
     End Class
 
