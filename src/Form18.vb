@@ -1130,7 +1130,7 @@ count_2:
                     cn_d.Open()
                     cm_d.ExecuteNonQuery()   '更新処理実行
                     cn_d.Close()
-                    CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(DataGridView1.CurrentRow.Index)
+                    CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(DataGridView1.SelectedCells(0).RowIndex)
                 End If
             Else
                 MessageBox.Show("YAKSUB20に登録されています" & vbCrLf & _

@@ -991,6 +991,7 @@ Handles DataGridView3.EditingControlShowing
             While kensaku_gyou < Me.DataGridView3.RowCount
                 If Me.DataGridView3.Item(1, kensaku_gyou).Value Like "*" + henkan + "*" _
  Or Me.DataGridView3.Item(1, kensaku_gyou).Value Like "*" + henkan1 + "*" Then
+                    Me.DataGridView3.ClearSelection()
                     Me.DataGridView3.Rows(kensaku_gyou).Selected = True
                     Me.DataGridView3.FirstDisplayedScrollingRowIndex = kensaku_gyou
                     kensaku_gyou = kensaku_gyou + 1
@@ -1016,6 +1017,7 @@ Handles DataGridView3.EditingControlShowing
             While kensaku_gyou1 < Me.DataGridView4.RowCount
 
                 If Me.DataGridView4.Item(1, kensaku_gyou1).Value Like "*" + Me.TextBox2.Text + "*" Then
+                    Me.DataGridView4.ClearSelection()
                     Me.DataGridView4.Rows(kensaku_gyou1).Selected = True
                     Me.DataGridView4.FirstDisplayedScrollingRowIndex = kensaku_gyou1
                     kensaku_gyou1 = kensaku_gyou1 + 1
@@ -1271,7 +1273,7 @@ a:
                 Dim result As MsgBoxResult
                 result = MsgBox("削除してよろしいですか", MsgBoxStyle.YesNo, "薬品削除")
                 If result = MsgBoxResult.Yes Then
-                    Me.DataGridView3.Rows.RemoveAt(Me.DataGridView3.CurrentRow.Index)
+                    Me.DataGridView3.Rows.RemoveAt(Me.DataGridView3.SelectedCells(0).RowIndex)
                 End If
             Else
                 MessageBox.Show("YAKSUB20に登録されています" & vbCrLf & "削除できません!!", "薬品削除")

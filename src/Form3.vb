@@ -1257,8 +1257,11 @@ Public Class Form3
     ''' </summary>
     Private Sub DataGridView1_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
         If DataGridView1.SelectedCells.Count > 0 And e.KeyCode = Keys.Enter Then  '選択されているかを確認
-            ' The grid must not move to the next row: 保存 books the selected one.
+            ' The grid must not move to the next row: 保存 books the selected one. Mono's grid
+            ' moves all the same, so the row is made current again once the key is handled.
             e.Handled = True
+            Dim picked As DataGridViewCell = DataGridView1.CurrentCell
+            BeginInvoke(New MethodInvoker(Sub() DataGridView1.CurrentCell = picked))
 
             TextBox2.Text = ""
             TextBox3.Text = ""
@@ -1388,8 +1391,11 @@ Public Class Form3
     ''' </summary>
     Private Sub DataGridView3_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView3.KeyDown
         If DataGridView3.SelectedCells.Count > 0 And e.KeyCode = Keys.Enter Then
-            ' The grid must not move to the next row: 保存 books the selected one.
+            ' The grid must not move to the next row: 保存 books the selected one. Mono's grid
+            ' moves all the same, so the row is made current again once the key is handled.
             e.Handled = True
+            Dim picked As DataGridViewCell = DataGridView3.CurrentCell
+            BeginInvoke(New MethodInvoker(Sub() DataGridView3.CurrentCell = picked))
             TextBox2.Text = ""
             TextBox3.Text = ""
             TextBox4.Text = ""

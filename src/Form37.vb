@@ -943,6 +943,7 @@ ck:
                 ' Like treats ?, #, * and [ in the search text as pattern characters.
                 If DataGridView3.Item(1, kensaku_gyou).Value Like "*" & ck_m & "*" Or DataGridView3.Item(1, kensaku_gyou).Value Like "*" & ck_m1 & "*" Then
 
+                    DataGridView3.ClearSelection()
                     DataGridView3.Rows(kensaku_gyou).Selected = True
                     DataGridView3.FirstDisplayedScrollingRowIndex = kensaku_gyou
                     kensaku_gyou += 1
@@ -974,6 +975,7 @@ ck:
             While kensaku_gyou1 < DataGridView4.RowCount
 
                 If DataGridView4.Item(1, kensaku_gyou1).Value Like "*" & TextBox2.Text & "*" Then
+                    DataGridView4.ClearSelection()
                     DataGridView4.Rows(kensaku_gyou1).Selected = True
                     DataGridView4.FirstDisplayedScrollingRowIndex = kensaku_gyou1
                     kensaku_gyou1 += 1

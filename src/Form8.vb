@@ -463,8 +463,8 @@ p:
                         oleDbConnectionstock_hot.Open()
                         cmdstock_hot.ExecuteNonQuery()
                         oleDbConnectionstock_hot.Close()
-                        DataGridView4.Rows.RemoveAt(cou) '削除
-                        ' After RemoveAt the next row shifts into index cou, so cou is not
+                        dtstockhot.DefaultView.Delete(cou) '削除
+                        ' After the delete the next row shifts into index cou, so cou is not
                         ' advanced and the bound shrinks by one; jumping to o also skips the
                         ' progress step for that row.
                         cou_max = cou_max - 1

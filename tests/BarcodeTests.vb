@@ -186,7 +186,9 @@ Public Class BarcodeTests
 
     <Fact>
     Public Sub OpensWithoutMedisFileChecksFieldsAndAsksBeforeClosing()
-        Harness.RunChild("BarcodeTests.NoMedisFile", Prepare(False))
+        Dim home As String = Prepare(False)
+        Harness.RunChild("BarcodeTests.NoMedisFile", home)
+        Assert.Equal("620001606", Harness.Scalar(Path.Combine(home, "weltera_stock", "stock.mdb"), "SELECT knpplus FROM yakhot WHERE jan_code = '4987000000042'"))
     End Sub
 
     Public Shared Sub NoMedisFile()
@@ -205,6 +207,16 @@ Public Class BarcodeTests
                           Harness.Ctl(Of TextBox)(f, "TextBox6").Text = "100"
                           Harness.Click(f, "Button2")
                           Assert.Equal(1, Grid(f).RowCount)
+                          ' A code in neither yakhot nor a MEDIS file goes to Form16 and is registered there.
+                          Scan(f, "4987000000042")
+                          Dim r As Form = Harness.WaitForm("Form16")
+                          Harness.Ctl(Of TextBox)(r, "TextBox1").Text = "コハルン"
+                          Harness.Click(r, "Button1")
+                          Harness.Ctl(Of DataGridView)(r, "DataGridView1").CurrentCell = Harness.Ctl(Of DataGridView)(r, "DataGridView1").Item(1, 0)
+                          Harness.Ctl(Of TextBox)(r, "TextBox6").Text = "100"
+                          Harness.Click(r, "Button2")
+                          Harness.Click(f, "Button2")
+                          Assert.Equal(2, Grid(f).RowCount)
                           Harness.Answer("No")
                           Harness.Click(f, "Button6")
                           Assert.True(f.Visible AndAlso Not Harness.FindForm("Form6").Enabled)

@@ -17,11 +17,22 @@ Public Class CsvImportTests
         IO.File.WriteAllLines(file, lines, Text.Encoding.GetEncoding("Shift-JIS"))
     End Sub
 
+    ''' <summary>A double-click on the first row as the grid takes one: down, double-click, up.</summary>
+    Private Shared Sub DoubleClick(ByVal grid As DataGridView)
+        Dim cell As Drawing.Rectangle = grid.GetCellDisplayRectangle(1, 0, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 2, cell.X + 2, cell.Y + 2, 0)
+        For Each m As String In {"OnMouseDown", "OnDoubleClick", "OnMouseUp"}
+            grid.GetType().GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {If(m = "OnDoubleClick", GetType(EventArgs), GetType(MouseEventArgs))}, Nothing).Invoke(grid, {e})
+        Next
+        Application.DoEvents()
+    End Sub
+
     <Fact>
     Public Sub CsvReceiptsAreBookedAndListed()
         Dim home As String = StockedHome()
-        ' A stocked drug, one not stocked whose 経過措置 has passed, and a code the master lacks.
-        WriteSjis(Path.Combine(home, "nyuka.csv"), "620001101,サクラミン,100", "620001202,ミドリノール,20", "999999999,コハルン錠,30")
+        ' A stocked drug, one not stocked whose 経過措置 has passed, a code the master lacks, and a
+        ' line without the 数量 column, which is left out.
+        WriteSjis(Path.Combine(home, "nyuka.csv"), "620001101,サクラミン,100", "620001202,ミドリノール,20", "999999999,コハルン錠,30", "620001303,ソラゾール")
         Harness.RunChild("CsvImportTests.BookCsv", home)
         Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
         Dim t As DataTable = Harness.Sql(db, "SELECT knpplus, amount, in_day FROM all_go_out ORDER BY knpplus")
@@ -49,15 +60,14 @@ Public Class CsvImportTests
                           ' Refused while a row is unmatched.
                           Harness.Answer("OK")
                           Harness.Click(f, "Button5")
-                          ' The unknown line is matched through Form22.
+                          ' The unknown line is matched through Form22, by a double-click.
                           g.CurrentCell = g.Item(0, 2)
                           Harness.Click(f, "Button3")
                           Assert.False(f.Enabled)
                           Dim s As Form = Harness.WaitForm("Form22")
                           Harness.Ctl(Of TextBox)(s, "TextBox1").Text = "ｺﾊﾙﾝ"
                           Harness.Click(s, "Button1")
-                          Harness.Ctl(Of DataGridView)(s, "DataGridView3").Rows(0).Selected = True
-                          Harness.Click(s, "Button2")
+                          DoubleClick(Harness.Ctl(Of DataGridView)(s, "DataGridView3"))
                           Harness.WaitFor(Function() f.Enabled, "Form21 enabled")
                           Assert.Equal("620001606", g.Item(0, 2).Value)
                           Assert.Equal("30", g.Item(2, 2).Value)
@@ -84,7 +94,7 @@ Public Class CsvImportTests
     <Fact>
     Public Sub DeliveredPricesAreWritten()
         Dim home As String = StockedHome()
-        WriteSjis(Path.Combine(home, "nonyu.csv"), "コード,品名,納入価", "620001101,サクラミン,9.5", "660001107,ユウヒ,7", "999999999,不明,3")
+        WriteSjis(Path.Combine(home, "nonyu.csv"), "コード,品名,納入価", "620001101,サクラミン,9.5", "660001107,ユウヒ,7", "999999999,不明,3", "620001303,ソラゾール")
         Harness.RunChild("CsvImportTests.ImportPrices", home)
     End Sub
 
@@ -99,7 +109,7 @@ Public Class CsvImportTests
                           Harness.Click(f, "Button2")
                           Harness.Ctl(Of TextBox)(f, "TextBox3").Text = "2"
                           Harness.Click(f, "Button2")
-                          Assert.Equal({"列番号は数値で入力してください", "2件の納入価を取込みました" & vbCrLf & "納入価が数値でない1行は取込みませんでした"}, Harness.Messages)
+                          Assert.Equal({"列番号は数値で入力してください", "2件の納入価を取込みました" & vbCrLf & "納入価が数値でない2行は取込みませんでした"}, Harness.Messages)
                           Harness.Click(f, "Button3")
                           ' 在庫一覧表 shows the new 単位納価.
                           Harness.Click(Harness.FindForm("Form6"), "Button8")

@@ -119,6 +119,10 @@ Public Class MonthlyTests
         ' A receipt inside the window is added and removed; a later one stays.
         Harness.Sql(Db(h), "INSERT INTO go_out VALUES ('620001202', 'ミドリノール錠20mg', '20', ?, '錠')", Harness.Era(m.AddMonths(-2).AddDays(14)))
         Harness.Sql(Db(h), "INSERT INTO go_out VALUES ('620001202', 'ミドリノール錠20mg', '5', ?, '錠')", Harness.Era(m.AddMonths(-1)))
+        ' Registered JAN codes.
+        For Each jan As String In {"4987000000011", "4987000000028", "4987000009999"}
+            Harness.Sql(Db(h), "INSERT INTO yakhot VALUES (?, '620001101', 'ｻｸﾗﾐﾝ錠5mg', '100', '錠', '8.00', '10.10', '')", jan)
+        Next
         Return h
     End Function
 
@@ -130,23 +134,29 @@ Public Class MonthlyTests
         Assert.Equal(zen, Harness.Scalar(Db(h), "SELECT kousin_day FROM kousin"))
     End Sub
 
+    ' With a MEDIS file, the JAN codes it holds leave yakhot.
     <Fact>
     Public Sub MonthlyUpdateWithPriceRefresh()
         Dim h As String = MonthlyHome()
+        ' MEDIS layout: field 5 is the JAN code.
+        File.WriteAllLines(Path.Combine(h, "weltera_stock", "MEDIS.TXT"), {"0,0,0,0,0,JAN", "0,0,0,0,0,4987000000011", "0,0,0,0,0,4987000000028"})
         Harness.RunChild("MonthlyTests.AnswerForm38Yes", h)
         AssertStockUpdated(h)
+        Assert.Equal("4987000009999", Harness.Scalar(Db(h), "SELECT group_concat(jan_code) FROM yakhot"))
         Assert.Equal("10.10", Cell(h, "yakcost", "620001101"))
         ' 経過措置 from the master (2024/03/31) has passed: price 0.
         Assert.Equal("R06/03/31", Cell(h, "[limit]", "620001202"))
         Assert.Equal("0", Cell(h, "yakcost", "620001202"))
     End Sub
 
-    ' The close box answers いいえ: the stock is updated, the prices are not.
+    ' The close box answers いいえ: the stock is updated, the prices are not. With no MEDIS file
+    ' yet, yakhot stays as it is.
     <Fact>
     Public Sub MonthlyUpdateForm38ClosedKeepsPrices()
         Dim h As String = MonthlyHome()
         Harness.RunChild("MonthlyTests.CloseForm38", h)
         AssertStockUpdated(h)
+        Assert.Equal("3", Harness.Scalar(Db(h), "SELECT count(*) FROM yakhot"))
         Assert.Equal("9.00", Cell(h, "yakcost", "620001101"))
         Assert.Equal("24.50", Cell(h, "yakcost", "620001202"))
     End Sub

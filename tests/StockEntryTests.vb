@@ -73,6 +73,8 @@ Public Class StockEntryTests
         Dim home As String = Registered(Today)
         Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
         Zaiko(db, "620001303", "ｿﾗｿﾞｰﾙ細粒10%", "30", "g", Harness.Era(Today.AddDays(-30)), "15.30", "R81/03/31")
+        ' Stored full-width, as the first registration stores YAKSUB20's names.
+        Zaiko(db, "640001106", "アサヒノン注10mL", "5", "管", Harness.Era(Today.AddDays(-30)), "120", "")
         Harness.Sql(db, "INSERT INTO sinki VALUES ('620001101','ｻｸﾗﾐﾝ錠5mg','0','錠',?,'10.10','','','1')", Harness.Era(Today))
         Harness.RunChild("StockEntryTests.StockMode", home)
         Dim day As String = Harness.Era(Date.Today)
@@ -90,18 +92,24 @@ Public Class StockEntryTests
                       Search(f, text, "Button1")
                       Assert.Equal("ｿﾗｿﾞｰﾙ細粒10%", Names(grid))
                   Next
+                  ' Jet's LIKE ignores width and kana: the katakana finds a name stored full-width
+                  ' as well as one stored half-width.
+                  Search(f, "アサヒ", "Button1")
+                  Assert.Equal("アサヒノン注10mL", Names(grid))
                   Search(f, "サクラ", "Button1")
                   Assert.Equal("ｻｸﾗﾐﾝ錠5mg", Names(grid))
                   ' 100 counted - (3x14 + 2x28) dispensed since z_day + 50 received = 52, by each
-                  ' way of picking.
+                  ' way of picking. Enter leaves the grid on the row, so 保存 books サクラミン.
+                  Search(f, "", "Button1")
+                  Assert.Equal("アサヒノン注10mL,ｻｸﾗﾐﾝ錠5mg,ｿﾗｿﾞｰﾙ細粒10%", Names(grid))
                   Dim stock As TextBox = Harness.Ctl(Of TextBox)(f, "TextBox2")
-                  DoubleClick(grid, 0)
-                  Assert.Equal("52", stock.Text)
-                  stock.Text = ""
-                  Enter(grid, 0)
+                  DoubleClick(grid, 1)
                   Assert.Equal("52", stock.Text)
                   stock.Text = ""
                   Harness.Click(f, "Button5")
+                  Assert.Equal("52", stock.Text)
+                  stock.Text = ""
+                  Enter(grid, 1)
                   Assert.Equal("52", stock.Text)
 
                   Harness.Answer("OK")
@@ -150,15 +158,16 @@ Public Class StockEntryTests
                   Assert.Equal({"既に薬品登録済です", "既に薬品登録済です", "既に薬品登録済です"}, Harness.Messages.Skip(1))
                   Assert.False(Harness.Ctl(Of TextBox)(f, "TextBox3").Enabled)
 
-                  Search(f, "ﾐﾄﾞﾘ", "Button1")
-                  DoubleClick(grid, 0)
+                  ' Enter on ミドリノール, with ハルカゼ below it: 保存 books ミドリノール.
+                  Search(f, "ジョウ", "Button1")
+                  Enter(grid, 1)
                   Harness.Ctl(Of TextBox)(f, "TextBox3").Text = "20"
                   Harness.Answer("Yes", "OK")
                   Harness.Click(f, "Button2")
                   Assert.Equal("新規薬品在庫登録しました", Harness.Messages.Last())
 
                   Search(f, "コハルン", "Button1")
-                  Enter(grid, 0)
+                  DoubleClick(grid, 0)
                   Harness.Ctl(Of TextBox)(f, "TextBox3").Text = "10"
                   Harness.Answer("Yes", "OK")
                   Harness.Click(f, "Button2")
@@ -236,13 +245,13 @@ Public Class StockEntryTests
         Start(Sub()
                   Dim f As Form = Open("Button3", "Form13")
                   Dim grid As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView1")
-                  Search(f, "コハルン", "Button3")
-                  Assert.Equal("ｺﾊﾙﾝ錠2mg", Names(grid))
+                  Search(f, "", "Button3")
+                  Assert.Equal("ｺﾊﾙﾝ錠2mg,ｻｸﾗﾐﾝ錠5mg", Names(grid))
                   grid.CurrentCell = grid(0, 0)
                   Harness.Answer("Yes", "OK")
                   Harness.Click(f, "Button2")
                   Assert.Equal("削除しました", Harness.Messages.Last())
-                  Assert.Equal(0, grid.RowCount)
+                  Assert.Equal("ｻｸﾗﾐﾝ錠5mg", Names(grid))
 
                   Search(f, "サクラ", "Button3")
                   grid.CurrentCell = grid(0, 0)
@@ -258,20 +267,21 @@ Public Class StockEntryTests
     Public Sub JanCodesAreEditedAndDeleted()
         Dim home As String = Registered(Today)
         Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
-        Harness.Sql(db, "INSERT INTO yakhot VALUES ('4987000000011','620001101','ｻｸﾗﾐﾝ錠5mg','100','錠','8.00','10.10',''), ('4987000000028','620001202','ﾐﾄﾞﾘﾉｰﾙ錠20mg','140','錠','20.00','24.50','')")
+        Harness.Sql(db, "INSERT INTO yakhot VALUES ('4987000000011','620001101','ｻｸﾗﾐﾝ錠5mg','100','錠','8.00','10.10',''), ('4987000000028','620001202','ﾐﾄﾞﾘﾉｰﾙ錠20mg','140','錠','20.00','24.50',''), ('4987000000035','660001107','ﾕｳﾋｸﾘｰﾑ1%','10','g','7.00','8.90','')")
         Harness.RunChild("StockEntryTests.JanCodes", home)
-        Assert.Equal("4987000000011,620001101,ｻｸﾗﾐﾝ錠5mg(PTP),500,錠,8.00,10.10,", Rows(db, "SELECT * FROM yakhot"))
+        Assert.Equal("4987000000011,620001101,ｻｸﾗﾐﾝ錠5mg(PTP),500,錠,8.00,10.10,;4987000000035,660001107,ﾕｳﾋｸﾘｰﾑ1%,10,g,7.00,8.90,", Rows(db, "SELECT * FROM yakhot"))
     End Sub
 
     Public Shared Sub JanCodes()
         Start(Sub()
                   Dim f As Form = Open("Button2", "Form17")
                   Dim grid As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView1")
-                  Assert.Equal(2, grid.RowCount)
+                  Assert.Equal(3, grid.RowCount)
                   grid.CurrentCell = grid(0, 1)
                   Harness.Answer("Yes", "OK")
                   Harness.Click(f, "Button2")
                   Assert.Equal("削除しました", Harness.Messages.Last())
+                  Assert.Equal({"ｻｸﾗﾐﾝ錠5mg", "ﾕｳﾋｸﾘｰﾑ1%"}, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)))
 
                   Search(f, "サクラ", "Button3")
                   Assert.Equal("ｻｸﾗﾐﾝ錠5mg", CStr(grid(2, 0).Value))

@@ -64,7 +64,10 @@ Public Class StocktakingTests
                           Assert.Equal("152  ", Row(f, "620001101"))
                           Assert.Equal("39.5  ", Row(f, "620001303"))
                           Assert.Equal("30  ", Row(f, "620001606"))
-                          ' 薬品検索 selects ソラゾール; 決定 opens Form19 on it; キャンセル changes nothing.
+                          ' With コハルン picked, 薬品検索 selects ソラゾール alone; 決定 opens Form19 on it;
+                          ' キャンセル changes nothing.
+                          Dim g As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView1")
+                          g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(x) x.Cells(0).Value = "620001606").Cells(0)
                           Harness.Ctl(Of TextBox)(f, "TextBox1").Text = "ソラゾール"
                           Harness.Click(f, "Button7")
                           Harness.Click(f, "Button2")
@@ -220,17 +223,24 @@ Public Class StocktakingTests
         Dim home As String = NewData()
         Harness.RunChild("StocktakingTests.Delete", home)
         Assert.Equal("620001101 620001202 620001303", String.Join(" ", Harness.Sql(Db(home), "SELECT knpplus FROM zaiko ORDER BY knpplus").Rows.Cast(Of DataRow)().Select(Function(r) r(0))))
+        Assert.Equal("35", Harness.Scalar(Db(home), "SELECT a_amount FROM tana WHERE knpplus = '620001303'"))
     End Sub
 
     Public Shared Sub Delete()
         Harness.Start(Sub()
                           Dim f As Form = Open()
                           Dim g As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView1")
-                          ' コハルン is not in YAKSUB20: removed.
-                          g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(x) x.Cells(0).Value = "620001606").Cells(0)
+                          Count(CountWindow(f, "620001303"), "35", Today)
+                          ' コハルン, found by 薬品検索 while ソラゾール is current, is not in YAKSUB20: its
+                          ' row goes, and the counts below stay with their drugs, in the draft too.
+                          Harness.Ctl(Of TextBox)(f, "TextBox1").Text = "コハルン"
+                          Harness.Click(f, "Button7")
                           Harness.Answer("Yes")
                           Harness.Click(f, "Button8")
                           Assert.Equal(3, g.RowCount)
+                          Assert.Equal("39.5 35 " & Harness.Era(Today), Row(f, "620001303"))
+                          Harness.Answer("Yes", "OK")
+                          Harness.Click(f, "Button3")
                           ' サクラミン is: refused.
                           g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(x) x.Cells(0).Value = "620001101").Cells(0)
                           Harness.Answer("OK")
