@@ -132,8 +132,11 @@ Public Class FirstStartTests
                              Assert.Equal(",12,,,,,,,7,2", Counts(g))
                              Assert.Equal("999999999", g(0, 9).Value)
 
-                             g.CurrentCell = g(0, 9)
-                             Harness.Answer("Yes")
+                             ' 薬品検索 selects テスト薬 alone while サクラミン is current; 削除 removes テスト薬.
+                             g.CurrentCell = g(0, 1)
+                             Harness.Ctl(Of TextBox)(f, "TextBox1").Text = "ﾃｽﾄ"
+                             Harness.Answer("OK", "Yes")
+                             Harness.Click(f, "Button7")
                              Harness.Click(f, "Button10")
                              g.CurrentCell = g(0, 3)
                              Harness.Answer("OK")

@@ -134,29 +134,31 @@ Public Class MonthlyTests
         Assert.Equal(zen, Harness.Scalar(Db(h), "SELECT kousin_day FROM kousin"))
     End Sub
 
-    ' With a MEDIS file, the JAN codes it holds leave yakhot.
+    ' Before the first JAN update there is no MEDIS file and yakhot stays; with one, the JAN
+    ' codes it holds leave yakhot at the next update.
     <Fact>
     Public Sub MonthlyUpdateWithPriceRefresh()
         Dim h As String = MonthlyHome()
-        ' MEDIS layout: field 5 is the JAN code.
-        File.WriteAllLines(Path.Combine(h, "weltera_stock", "MEDIS.TXT"), {"0,0,0,0,0,JAN", "0,0,0,0,0,4987000000011", "0,0,0,0,0,4987000000028"})
         Harness.RunChild("MonthlyTests.AnswerForm38Yes", h)
         AssertStockUpdated(h)
-        Assert.Equal("4987000009999", Harness.Scalar(Db(h), "SELECT group_concat(jan_code) FROM yakhot"))
+        Assert.Equal("3", Harness.Scalar(Db(h), "SELECT count(*) FROM yakhot"))
         Assert.Equal("10.10", Cell(h, "yakcost", "620001101"))
         ' 経過措置 from the master (2024/03/31) has passed: price 0.
         Assert.Equal("R06/03/31", Cell(h, "[limit]", "620001202"))
         Assert.Equal("0", Cell(h, "yakcost", "620001202"))
+        ' MEDIS layout: field 5 is the JAN code.
+        File.WriteAllLines(Path.Combine(h, "weltera_stock", "MEDIS.TXT"), {"0,0,0,0,0,JAN", "0,0,0,0,0,4987000000011", "0,0,0,0,0,4987000000028"})
+        Harness.Sql(Db(h), "UPDATE kousin SET kousin_day = ?", Harness.Era(New Date(Today.Year, Today.Month, 1).AddMonths(-3)))
+        Harness.RunChild("MonthlyTests.AnswerForm38Yes", h)
+        Assert.Equal("4987000009999", Harness.Scalar(Db(h), "SELECT group_concat(jan_code) FROM yakhot"))
     End Sub
 
-    ' The close box answers いいえ: the stock is updated, the prices are not. With no MEDIS file
-    ' yet, yakhot stays as it is.
+    ' The close box answers いいえ: the stock is updated, the prices are not.
     <Fact>
     Public Sub MonthlyUpdateForm38ClosedKeepsPrices()
         Dim h As String = MonthlyHome()
         Harness.RunChild("MonthlyTests.CloseForm38", h)
         AssertStockUpdated(h)
-        Assert.Equal("3", Harness.Scalar(Db(h), "SELECT count(*) FROM yakhot"))
         Assert.Equal("9.00", Cell(h, "yakcost", "620001101"))
         Assert.Equal("24.50", Cell(h, "yakcost", "620001202"))
     End Sub

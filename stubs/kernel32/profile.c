@@ -120,6 +120,7 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *val
         }
         fwrite(line, 1, next - line, out);
     }
+    if (line > text && line[-1] != '\n') fputs("\r\n", out);  /* a last line with no line end */
     if (!section_seen) fprintf(out, "[%s]\r\n", app);
     fprintf(out, "%s=%s\r\n", key, value ? value : "");
     if (rest) fputs(rest, out);
