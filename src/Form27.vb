@@ -21,10 +21,10 @@ Public Class Form27
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Form28.kikin_retu = NumericUpDown1.Value
-        Form28.yakname_retu = NumericUpDown2.Value
-        Form28.zaiko_retu = NumericUpDown3.Value
-        Form28.nyuko_retu = NumericUpDown4.Value
+        Form28.kikin_retu = Val(NumericUpDown1.Text)
+        Form28.yakname_retu = Val(NumericUpDown2.Text)
+        Form28.zaiko_retu = Val(NumericUpDown3.Text)
+        Form28.nyuko_retu = Val(NumericUpDown4.Text)
         Form28.count = 1
         Me.Close()
     End Sub

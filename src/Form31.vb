@@ -24,9 +24,9 @@ Public Class Form31
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Form18.kikin_retu = NumericUpDown1.Value
-        Form18.yakname_retu = NumericUpDown2.Value
-        Form18.zaiko_retu = NumericUpDown3.Value
+        Form18.kikin_retu = Val(NumericUpDown1.Text)
+        Form18.yakname_retu = Val(NumericUpDown2.Text)
+        Form18.zaiko_retu = Val(NumericUpDown3.Text)
         Form18.count = 1
         Me.Close()
     End Sub

@@ -370,10 +370,10 @@ Private Function hizuke(ByVal s As String) As String
                 stLine_yaku = MySR.ReadLine
             Loop
 
-            ' Reached only when the code is not in the drug master: the price is zeroed, s_cost
-            ' cleared and zaikei set to "99". Since the price is then "0", a later run does not
-            ' repeat this.
-            If DataGridView1(5, cou).Value <> "0" And Val(DataGridView1(8, cou).Value) < 100 Then
+            ' Reached only when the code is not in the drug master: a drug (zaikei, the 剤形, below 50)
+            ' gets its price zeroed, s_cost cleared and zaikei set to "99"; 薬価収載外 items (分類
+            ' 50-98) are left alone. Since the price is then "0", a later run does not repeat this.
+            If DataGridView1(5, cou).Value <> "0" And Val(DataGridView1(8, cou).Value) < 50 Then
 
                 DataGridView1(5, cou).Value = "0"
                 Dim oleDbConnection_0 As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & _

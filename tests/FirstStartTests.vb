@@ -123,9 +123,9 @@ Public Class FirstStartTests
                              Harness.ChooseFile(csv)
                              Harness.OnForm("Form27", Sub(f27)
                                                   Assert.Equal("コハルン錠2mg", Harness.Ctl(Of DataGridView)(f27, "DataGridView1")(2, 1).Value)
-                                                  Harness.Ctl(Of NumericUpDown)(f27, "NumericUpDown1").Value = 1
-                                                  Harness.Ctl(Of NumericUpDown)(f27, "NumericUpDown2").Value = 2
-                                                  Harness.Ctl(Of NumericUpDown)(f27, "NumericUpDown3").Value = 3
+                                                  Harness.Ctl(Of NumericUpDown)(f27, "NumericUpDown1").Text = "1"
+                                                  Harness.Ctl(Of NumericUpDown)(f27, "NumericUpDown2").Text = "2"
+                                                  Harness.Ctl(Of NumericUpDown)(f27, "NumericUpDown3").Text = "3"
                                                   Harness.Click(f27, "Button1")
                                               End Sub)
                              Harness.Click(f, "Button5")

@@ -135,11 +135,14 @@ Public Class MonthlyTests
     End Sub
 
     ' Before the first JAN update there is no MEDIS file and yakhot stays; with one, the JAN
-    ' codes it holds leave yakhot at the next update.
+    ' codes it holds leave yakhot at the next update. A 薬価収載外 item (分類 50) is in no
+    ' master and keeps its price.
     <Fact>
     Public Sub MonthlyUpdateWithPriceRefresh()
         Dim h As String = MonthlyHome()
+        Harness.Sql(Db(h), "INSERT INTO zaiko VALUES ('4987000000035','不織布マスクL','10','枚','','30','21.5','','50','','','','')")
         Harness.RunChild("MonthlyTests.AnswerForm38Yes", h)
+        Assert.Equal("30 21.5 50", Harness.Scalar(Db(h), "SELECT yakcost || ' ' || s_cost || ' ' || zaikei FROM zaiko WHERE knpplus = '4987000000035'"))
         AssertStockUpdated(h)
         Assert.Equal("3", Harness.Scalar(Db(h), "SELECT count(*) FROM yakhot"))
         Assert.Equal("10.10", Cell(h, "yakcost", "620001101"))

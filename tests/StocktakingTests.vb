@@ -122,9 +122,9 @@ Public Class StocktakingTests
                                                                                Assert.Equal("1", g.Columns(1).HeaderText)
                                                                                Assert.Equal("基金コード", g.Rows(0).Cells(1).Value)
                                                                                Assert.Equal(5, g.RowCount)
-                                                                               Harness.Ctl(Of NumericUpDown)(w, "NumericUpDown1").Value = 1
-                                                                               Harness.Ctl(Of NumericUpDown)(w, "NumericUpDown2").Value = 2
-                                                                               Harness.Ctl(Of NumericUpDown)(w, "NumericUpDown3").Value = 3
+                                                                               Harness.Ctl(Of NumericUpDown)(w, "NumericUpDown1").Text = "1"
+                                                                               Harness.Ctl(Of NumericUpDown)(w, "NumericUpDown2").Text = "2"
+                                                                               Harness.Ctl(Of NumericUpDown)(w, "NumericUpDown3").Text = "3"
                                                                                Harness.Click(w, "Button1")
                                                                            End Sub)
                           Harness.Click(f, "Button6")
