@@ -7,7 +7,7 @@ Public Class BarcodeTests
     ''' <summary>A database past its first registration: サクラミン stocked, in yakhot and waiting in sinki.</summary>
     Private Shared Function Prepare(ByVal medis As Boolean) As String
         Dim home As String = Harness.NewHome()
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Harness.Sql(db, "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
         Harness.Sql(db, "INSERT INTO zaiko VALUES ('620001101','サクラミン錠5mg','50','錠',?,'10.10','','','1','','','','')", Harness.Era(Today))
         Harness.Sql(db, "INSERT INTO sinki VALUES ('620001101','サクラミン錠5mg','0','錠',?,'10.10','','','1')", Harness.Era(Today))
@@ -50,7 +50,7 @@ Public Class BarcodeTests
     Public Sub ScanFromYakhotAndMedisThenSave()
         Dim home As String = Prepare(True)
         Harness.RunChild("BarcodeTests.ScanAndSave", home)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         For Each t As String In {"go_out", "all_go_out"}
             Assert.Equal("100|" & Harness.Era(Today), Harness.Scalar(db, "SELECT amount || '|' || in_day FROM " & t & " WHERE knpplus = '620001101'"))
             Assert.Equal("300", Harness.Scalar(db, "SELECT amount FROM " & t & " WHERE knpplus = '620001606'"))
@@ -100,7 +100,7 @@ Public Class BarcodeTests
     Public Sub UnknownJanRegisteredBothWays()
         Dim home As String = Prepare(True)
         Harness.RunChild("BarcodeTests.RegisterBothWays", home)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Assert.Equal("620001606|ｺﾊﾙﾝ錠2mg|100|錠|9|11.20", Harness.Scalar(db, "SELECT knpplus || '|' || yakname || '|' || souryou || '|' || yakunit || '|' || d_price || '|' || yakcost FROM yakhot WHERE jan_code = '4987000000042'"))
         Assert.Equal("14900000000057|ハルカゼサポート|1|個|300|500", Harness.Scalar(db, "SELECT knpplus || '|' || yakname || '|' || souryou || '|' || yakunit || '|' || d_price || '|' || yakcost FROM yakhot WHERE jan_code = '14900000000057'"))
         Assert.Equal("3", Harness.Scalar(db, "SELECT count(*) FROM yakhot"))
@@ -160,7 +160,7 @@ Public Class BarcodeTests
     Public Sub RegistrationLeftUnusedWritesNoYakhot()
         Dim home As String = Prepare(True)
         Harness.RunChild("BarcodeTests.RegisterThenClear", home)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Assert.Equal("1", Harness.Scalar(db, "SELECT count(*) FROM yakhot"))
     End Sub
 
@@ -188,7 +188,7 @@ Public Class BarcodeTests
     Public Sub OpensWithoutMedisFileChecksFieldsAndAsksBeforeClosing()
         Dim home As String = Prepare(False)
         Harness.RunChild("BarcodeTests.NoMedisFile", home)
-        Assert.Equal("620001606", Harness.Scalar(Path.Combine(home, "weltera_stock", "stock.mdb"), "SELECT knpplus FROM yakhot WHERE jan_code = '4987000000042'"))
+        Assert.Equal("620001606", Harness.Scalar(Harness.Db(home), "SELECT knpplus FROM yakhot WHERE jan_code = '4987000000042'"))
     End Sub
 
     Public Shared Sub NoMedisFile()

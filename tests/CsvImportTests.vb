@@ -4,7 +4,7 @@ Public Class CsvImportTests
     ''' <summary>A registered database with サクラミン and ユウヒクリーム stocked (zaiko and tana as Form37 writes them) and サクラミン in sinki.</summary>
     Private Shared Function StockedHome() As String
         Dim home As String = Harness.NewHome()
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Harness.Sql(db, "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
         Harness.Sql(db, "INSERT INTO zaiko VALUES ('620001101','ｻｸﾗﾐﾝ錠5mg','50','錠',?,'10.10','','','1','','','','')", Harness.Era(Today))
         Harness.Sql(db, "INSERT INTO zaiko VALUES ('660001107','ﾕｳﾋｸﾘｰﾑ1%','20','g',?,'8.90','','','6','','','','')", Harness.Era(Today))
@@ -34,7 +34,7 @@ Public Class CsvImportTests
         ' line without the 数量 column, which is left out.
         WriteSjis(Path.Combine(home, "nyuka.csv"), "620001101,サクラミン,100", "620001202,ミドリノール,20", "999999999,コハルン錠,30", "620001303,ソラゾール")
         Harness.RunChild("CsvImportTests.BookCsv", home)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Dim t As DataTable = Harness.Sql(db, "SELECT knpplus, amount, in_day FROM all_go_out ORDER BY knpplus")
         Assert.Equal({"620001101 100", "620001202 20", "620001606 30"}, t.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)).ToArray())
         Assert.All(t.Rows.Cast(Of DataRow), Sub(r) Assert.Equal(Harness.Era(Today), r(2)))

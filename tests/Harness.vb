@@ -33,9 +33,14 @@ Public Class Harness
 
     Public Shared ReadOnly Property StockMdb As String
         Get
-            Return Path.Combine(Home, "weltera_stock", "stock.mdb")
+            Return Db(Home)
         End Get
     End Property
+
+    ''' <summary>stock.mdb under the given HOME.</summary>
+    Public Shared Function Db(ByVal home As String) As String
+        Return Path.Combine(home, "weltera_stock", "stock.mdb")
+    End Function
 
     Public Shared ReadOnly Property ReceptMdb As String
         Get
@@ -48,7 +53,7 @@ Public Class Harness
         Dim h As String = Path.Combine(Path.GetTempPath(), "stocktest-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(h, "weltera_stock"))
         Directory.CreateDirectory(Path.Combine(h, "RPPCAL"))
-        RunScript(Path.Combine(h, "weltera_stock", "stock.mdb"), Path.Combine(Root, "src", "stock.sql"))
+        RunScript(Db(h), Path.Combine(Root, "src", "stock.sql"))
         RunScript(Path.Combine(h, "RPPCAL", "recept.mdb"), Path.Combine(Root, "stubs", "RPPCAL", "recept.sql"))
         For Each f As String In Directory.GetFiles(Path.Combine(Root, "stubs", "RPPCAL"), "*.csv")
             File.Copy(f, Path.Combine(h, "RPPCAL", Path.GetFileName(f)))

@@ -7,7 +7,7 @@ Public Class JanUpdateTests
     <Fact>
     Public Sub UpdateInstallsTheNewestDataThenSaysItIsCurrent()
         Dim home As String = Harness.NewHome()
-        Harness.Sql(Path.Combine(home, "weltera_stock", "stock.mdb"), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
+        Harness.Sql(Harness.Db(home), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         Dim port As Integer = DirectCast(probe.LocalEndpoint, IPEndPoint).Port

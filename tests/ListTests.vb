@@ -16,7 +16,7 @@ Public Class ListTests
     ''' </summary>
     Private Shared Function Prepare() As String
         Dim home As String = Harness.NewHome()
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Harness.Sql(db, "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(New Date(Today.Year, Today.Month, 1).AddMonths(-1)))
         Harness.Sql(db, "CREATE TABLE b_class (id TEXT(50),b_name TEXT(50),b1 TEXT(50),b2 TEXT(50),b3 TEXT(50))")
         Harness.Sql(db, "INSERT INTO b_class VALUES ('50','衛生材料','','',''), ('51','健康食品','','','')")
@@ -197,7 +197,7 @@ Public Class ListTests
     <Fact>
     Public Sub ClassRegistration()
         Dim home As String = Prepare()
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Harness.Sql(db, "DELETE FROM b_class")
         Harness.RunChild("ListTests.ClassScenario", home)
         Assert.Equal({"50 衛生材料", "98 上限"}, Harness.Sql(db, "SELECT id || ' ' || b_name FROM b_class ORDER BY id").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
@@ -255,7 +255,7 @@ Public Class ListTests
     <Fact>
     Public Sub NonListedMaster()
         Dim home As String = Prepare()
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Harness.Sql(db, "INSERT INTO zaiko VALUES ('B00000002','ｱﾙｺｰﾙ綿','3','箱',?,'250','150','','51','','','','')", D(60))
         Harness.Sql(db, "INSERT INTO yakhot VALUES ('4900000000028','B00000002','ｱﾙｺｰﾙ綿','1','箱','150','250','')")
         Harness.RunChild("ListTests.NonListedScenario", home)

@@ -8,7 +8,7 @@ Public Class SettingsTests
 
     Private Shared Function RegisteredHome() As String
         Dim home As String = Harness.NewHome()
-        Harness.Sql(Path.Combine(home, "weltera_stock", "stock.mdb"), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
+        Harness.Sql(Harness.Db(home), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
         Return home
     End Function
 
@@ -37,7 +37,7 @@ Public Class SettingsTests
         Assert.False(Directory.Exists(Path.Combine(home, "weltera_stock", "temp")))
         Dim kept As String() = {"stock20200102.mdb", "stock20200103.mdb", "stock20200104.mdb", "stock20200105.mdb", "stock20200106.mdb", "stock20200107.mdb", Today8}
         Assert.Equal(kept, Names(backup))
-        Assert.Equal(File.ReadAllBytes(Path.Combine(home, "weltera_stock", "stock.mdb")), File.ReadAllBytes(Path.Combine(backup, Today8)))
+        Assert.Equal(File.ReadAllBytes(Harness.Db(home)), File.ReadAllBytes(Path.Combine(backup, Today8)))
     End Sub
 
     Public Shared Sub ExitNoThenYes()
@@ -59,7 +59,7 @@ Public Class SettingsTests
     <Fact>
     Public Sub SettingsHoldAfterCloseAndRestart()
         Dim home As String = RegisteredHome()
-        Harness.Sql(Path.Combine(home, "weltera_stock", "stock.mdb"), "INSERT INTO go_out VALUES ('620001101', 'サクラミン錠', '10', ?, '錠')", Harness.Era(Today))
+        Harness.Sql(Harness.Db(home), "INSERT INTO go_out VALUES ('620001101', 'サクラミン錠', '10', ?, '錠')", Harness.Era(Today))
         Dim backup As String = Path.Combine(home, "bk", "BACKUP")
         Directory.CreateDirectory(backup)
         Directory.CreateDirectory(Path.Combine(home, "csv"))
@@ -161,7 +161,7 @@ Public Class SettingsTests
     Public Sub WholesalersRegisterRenameDelete()
         Dim home As String = RegisteredHome()
         Harness.RunChild("SettingsTests.Wholesalers", home)
-        Dim t As DataTable = Harness.Sql(Path.Combine(home, "weltera_stock", "stock.mdb"), "SELECT id, t_name FROM tonya")
+        Dim t As DataTable = Harness.Sql(Harness.Db(home), "SELECT id, t_name FROM tonya")
         Assert.Equal({"1", "さくら薬品株式会社"}, t.Rows.Cast(Of DataRow).Select(Function(r) r.ItemArray).Single())
         Harness.RunChild("SettingsTests.WholesalersAfterRestart", home)
     End Sub

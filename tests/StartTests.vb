@@ -4,9 +4,9 @@ Public Class StartTests
     <Fact>
     Public Sub MenuComesUpOnARegisteredDatabase()
         Dim home As String = Harness.NewHome()
-        Harness.Sql(Path.Combine(home, "weltera_stock", "stock.mdb"), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
+        Harness.Sql(Harness.Db(home), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
         Harness.RunChild("StartTests.MenuUp", home)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Assert.Equal("0", Harness.Scalar(db, "SELECT count(*) FROM b_class"))
         Assert.NotNull(Harness.Scalar(db, "SELECT count(*) FROM all_go_out"))
         Dim ini As String = File.ReadAllText(Path.Combine(home, "weltera_stock", "stock.ini"))

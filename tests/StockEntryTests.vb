@@ -11,7 +11,7 @@ Public Class StockEntryTests
     ' import YAKSUB20 (Start answers No) instead of clearing sinki.
     Private Shared Function Registered(ByVal kousinDay As Date) As String
         Dim home As String = Harness.NewHome()
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Harness.Sql(db, "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(kousinDay))
         Zaiko(db, "620001101", "ｻｸﾗﾐﾝ錠5mg", "100", "錠", Harness.Era(Today.AddDays(-30)), "10.10", "")
         Harness.Sql(db, "INSERT INTO go_out VALUES ('620001101','ｻｸﾗﾐﾝ錠5mg','50',?,'錠'), ('620001101','ｻｸﾗﾐﾝ錠5mg','7',?,'錠')", Harness.Era(Today.AddDays(-5)), Harness.Era(Today.AddDays(-40)))
@@ -71,7 +71,7 @@ Public Class StockEntryTests
     <Fact>
     Public Sub StockModeBooksAReceiptAndAnIssue()
         Dim home As String = Registered(Today)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Zaiko(db, "620001303", "ｿﾗｿﾞｰﾙ細粒10%", "30", "g", Harness.Era(Today.AddDays(-30)), "15.30", "R81/03/31")
         ' Stored full-width, as the first registration stores YAKSUB20's names.
         Zaiko(db, "640001106", "アサヒノン注10mL", "5", "管", Harness.Era(Today.AddDays(-30)), "120", "")
@@ -131,7 +131,7 @@ Public Class StockEntryTests
     Public Sub NewDrugModeRegistersOnlyUnstockedDrugs()
         Dim home As String = Registered(Today)
         Harness.RunChild("StockEntryTests.NewDrugMode", home)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Dim day As String = Harness.Era(Date.Today)
         Assert.Equal("1", Harness.Scalar(db, "SELECT count(*) FROM zaiko WHERE knpplus = '620001101'"))
         ' ミドリノール's 経過措置 has passed: price 0.
@@ -180,7 +180,7 @@ Public Class StockEntryTests
         ' Twenty days back: ソラゾール was dispensed 1.5 x 7 since, アサヒノン only before.
         Dim kousin As String = Harness.Era(Today.AddDays(-20))
         Dim home As String = Registered(Today.AddDays(-20))
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         For Each d As String() In {New String() {"620001303", "ソラゾール細粒10%", "g", "15.30"}, New String() {"640001106", "アサヒノン注10mL", "管", "120"}}
             Zaiko(db, d(0), d(1), "0", d(2), kousin, d(3), "")
             Harness.Sql(db, "INSERT INTO sinki VALUES (?,?,'0',?,?,?,'','','1')", d(0), d(1), d(2), kousin, d(3))
@@ -235,7 +235,7 @@ Public Class StockEntryTests
     <Fact>
     Public Sub DeleteRemovesOnlyDrugsOutsideYaksub20()
         Dim home As String = Registered(Today)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Zaiko(db, "620001606", "ｺﾊﾙﾝ錠2mg", "10", "錠", Harness.Era(Today), "11.20", "")
         Harness.RunChild("StockEntryTests.Delete", home)
         Assert.Equal("620001101", Rows(db, "SELECT knpplus FROM zaiko"))
@@ -266,7 +266,7 @@ Public Class StockEntryTests
     <Fact>
     Public Sub JanCodesAreEditedAndDeleted()
         Dim home As String = Registered(Today)
-        Dim db As String = Path.Combine(home, "weltera_stock", "stock.mdb")
+        Dim db As String = Harness.Db(home)
         Harness.Sql(db, "INSERT INTO yakhot VALUES ('4987000000011','620001101','ｻｸﾗﾐﾝ錠5mg','100','錠','8.00','10.10',''), ('4987000000028','620001202','ﾐﾄﾞﾘﾉｰﾙ錠20mg','140','錠','20.00','24.50',''), ('4987000000035','660001107','ﾕｳﾋｸﾘｰﾑ1%','10','g','7.00','8.90','')")
         Harness.RunChild("StockEntryTests.JanCodes", home)
         Assert.Equal("4987000000011,620001101,ｻｸﾗﾐﾝ錠5mg(PTP),500,錠,8.00,10.10,;4987000000035,660001107,ﾕｳﾋｸﾘｰﾑ1%,10,g,7.00,8.90,", Rows(db, "SELECT * FROM yakhot"))

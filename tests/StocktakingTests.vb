@@ -11,18 +11,14 @@ Public Class StocktakingTests
     ''' </summary>
     Private Shared Function NewData() As String
         Dim home As String = Harness.NewHome()
-        Harness.Sql(Db(home), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
+        Harness.Sql(Harness.Db(home), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
         For Each d As String() In {New String() {"620001101", "サクラミン錠5mg", "200"}, New String() {"620001303", "ソラゾール細粒10%", "50"},
                                    New String() {"620001606", "コハルン錠2mg", "30"}, New String() {"620001202", "ミドリノール錠20mg", "10"}}
-            Harness.Sql(Db(home), "INSERT INTO zaiko VALUES (?,?,?,'錠',?,'1','','','1','','','','')", d(0), d(1), d(2), Harness.Era(Today.AddDays(-20)))
-            Harness.Sql(Db(home), "INSERT INTO tana VALUES (?,?,'','','')", d(0), d(1))
+            Harness.Sql(Harness.Db(home), "INSERT INTO zaiko VALUES (?,?,?,'錠',?,'1','','','1','','','','')", d(0), d(1), d(2), Harness.Era(Today.AddDays(-20)))
+            Harness.Sql(Harness.Db(home), "INSERT INTO tana VALUES (?,?,'','','')", d(0), d(1))
         Next
-        Harness.Sql(Db(home), "INSERT INTO go_out VALUES ('620001101','サクラミン錠5mg','50',?,'錠')", Harness.Era(Today.AddDays(-5)))
+        Harness.Sql(Harness.Db(home), "INSERT INTO go_out VALUES ('620001101','サクラミン錠5mg','50',?,'錠')", Harness.Era(Today.AddDays(-5)))
         Return home
-    End Function
-
-    Private Shared Function Db(ByVal home As String) As String
-        Return Path.Combine(home, "weltera_stock", "stock.mdb")
     End Function
 
     ''' <summary>Opens 棚卸 from the menu, answering its question; its progress window has run out.</summary>
@@ -143,13 +139,13 @@ Public Class StocktakingTests
         Dim home As String = NewData()
         Harness.RunChild("StocktakingTests.SaveDraft", home)
         ' The count date is kept one day on; an uncounted row keeps only its book stock.
-        Assert.Equal("152 150 " & Harness.Era(Today), String.Join(" ", Harness.Sql(Db(home), "SELECT b_amount, a_amount, kakutei_day FROM tana WHERE knpplus = '620001101'").Rows(0).ItemArray))
-        Assert.Equal("39.5  ", String.Join(" ", Harness.Sql(Db(home), "SELECT b_amount, a_amount, kakutei_day FROM tana WHERE knpplus = '620001303'").Rows(0).ItemArray))
-        Assert.Equal("1", Harness.Scalar(Db(home), "SELECT tana_day FROM kousin"))
+        Assert.Equal("152 150 " & Harness.Era(Today), String.Join(" ", Harness.Sql(Harness.Db(home), "SELECT b_amount, a_amount, kakutei_day FROM tana WHERE knpplus = '620001101'").Rows(0).ItemArray))
+        Assert.Equal("39.5  ", String.Join(" ", Harness.Sql(Harness.Db(home), "SELECT b_amount, a_amount, kakutei_day FROM tana WHERE knpplus = '620001303'").Rows(0).ItemArray))
+        Assert.Equal("1", Harness.Scalar(Harness.Db(home), "SELECT tana_day FROM kousin"))
         ' While the draft is open the monthly update waits, though the last one is months old.
-        Harness.Sql(Db(home), "UPDATE kousin SET kousin_day = ?", Harness.Era(Today.AddMonths(-3)))
+        Harness.Sql(Harness.Db(home), "UPDATE kousin SET kousin_day = ?", Harness.Era(Today.AddMonths(-3)))
         Harness.RunChild("StocktakingTests.RestoreDraft", home)
-        Assert.Equal(Harness.Era(Today.AddMonths(-3)), Harness.Scalar(Db(home), "SELECT kousin_day FROM kousin"))
+        Assert.Equal(Harness.Era(Today.AddMonths(-3)), Harness.Scalar(Harness.Db(home), "SELECT kousin_day FROM kousin"))
     End Sub
 
     Public Shared Sub SaveDraft()
@@ -181,21 +177,21 @@ Public Class StocktakingTests
     <Fact>
     Public Sub ConfirmAppliesTheCounts()
         Dim home As String = NewData()
-        Harness.Sql(Db(home), "UPDATE kousin SET tana_day = '1'")
-        Harness.Sql(Db(home), "UPDATE zaiko SET z_day = ? WHERE knpplus = '620001202'", Harness.Era(Today.AddDays(1)))
+        Harness.Sql(Harness.Db(home), "UPDATE kousin SET tana_day = '1'")
+        Harness.Sql(Harness.Db(home), "UPDATE zaiko SET z_day = ? WHERE knpplus = '620001202'", Harness.Era(Today.AddDays(1)))
         For Each t As String() In {New String() {"620001101", "152", "150", Harness.Era(Today)}, New String() {"620001303", "39.5", "abc", Harness.Era(Today)},
                                    New String() {"620001606", "30", "", ""}, New String() {"620001202", "10", "8", Harness.Era(Today.AddDays(-4))}}
-            Harness.Sql(Db(home), "UPDATE tana SET b_amount = ?, a_amount = ?, kakutei_day = ? WHERE knpplus = ?", t(1), t(2), t(3), t(0))
+            Harness.Sql(Harness.Db(home), "UPDATE tana SET b_amount = ?, a_amount = ?, kakutei_day = ? WHERE knpplus = ?", t(1), t(2), t(3), t(0))
         Next
         Harness.RunChild("StocktakingTests.Confirm", home)
         ' The difference to the book stock is applied; a row stocked after its count date is
         ' dated back to the day after the count, and kousin_day goes to the 1st of that month.
-        Dim z As DataTable = Harness.Sql(Db(home), "SELECT knpplus, amount, z_day FROM zaiko ORDER BY knpplus")
+        Dim z As DataTable = Harness.Sql(Harness.Db(home), "SELECT knpplus, amount, z_day FROM zaiko ORDER BY knpplus")
         Assert.Equal({"620001101 198 " & Harness.Era(Today.AddDays(-20)), "620001202 8 " & Harness.Era(Today.AddDays(-4)),
                       "620001303 50.5 " & Harness.Era(Today.AddDays(-20)), "620001606 30 " & Harness.Era(Today.AddDays(-20))},
                      z.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(" ", r.ItemArray)))
         Dim counted As Date = Today.AddDays(-5)
-        Assert.Equal("0 " & Harness.Era(New Date(counted.Year, counted.Month, 1)), String.Join(" ", Harness.Sql(Db(home), "SELECT tana_day, kousin_day FROM kousin").Rows(0).ItemArray))
+        Assert.Equal("0 " & Harness.Era(New Date(counted.Year, counted.Month, 1)), String.Join(" ", Harness.Sql(Harness.Db(home), "SELECT tana_day, kousin_day FROM kousin").Rows(0).ItemArray))
     End Sub
 
     Public Shared Sub Confirm()
@@ -222,8 +218,8 @@ Public Class StocktakingTests
     Public Sub MasterDelete()
         Dim home As String = NewData()
         Harness.RunChild("StocktakingTests.Delete", home)
-        Assert.Equal("620001101 620001202 620001303", String.Join(" ", Harness.Sql(Db(home), "SELECT knpplus FROM zaiko ORDER BY knpplus").Rows.Cast(Of DataRow)().Select(Function(r) r(0))))
-        Assert.Equal("35", Harness.Scalar(Db(home), "SELECT a_amount FROM tana WHERE knpplus = '620001303'"))
+        Assert.Equal("620001101 620001202 620001303", String.Join(" ", Harness.Sql(Harness.Db(home), "SELECT knpplus FROM zaiko ORDER BY knpplus").Rows.Cast(Of DataRow)().Select(Function(r) r(0))))
+        Assert.Equal("35", Harness.Scalar(Harness.Db(home), "SELECT a_amount FROM tana WHERE knpplus = '620001303'"))
     End Sub
 
     Public Shared Sub Delete()
