@@ -467,7 +467,7 @@ Public Class Form18
             Loop
             ' After running past the last row the next search starts from the top.
             If kensaku_gyou = DataGridView1.RowCount Then
-                MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "薬品検索")
+                MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou = 0
             End If
         End If
@@ -536,7 +536,7 @@ Public Class Form18
             End If
         Next
         If tem_kansei_ck = 0 Then
-            MsgBox("在庫入力されていません", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "一時保存")
+            MsgBox("在庫入力されていません", MsgBoxStyle.OkOnly, "一時保存")
             Exit Sub
         End If
         Dim result As MsgBoxResult
@@ -601,7 +601,7 @@ Public Class Form18
         Form24.Close()
         Form24.Cursor = Cursors.Default
         Me.Enabled = True
-        MsgBox("保存しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "一時保存")
+        MsgBox("保存しました", MsgBoxStyle.OkOnly, "一時保存")
     End Sub
 
     Private Sub Button4_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button4.Click
@@ -628,7 +628,7 @@ Public Class Form18
 
         ' Finalizing needs a count date on every row.
         If kansei_ck = 1 Then
-            MsgBox("すべて在庫入力されていません", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "在庫確定")
+            MsgBox("すべて在庫入力されていません", MsgBoxStyle.OkOnly, "在庫確定")
             Exit Sub
         End If
 
@@ -680,7 +680,7 @@ Public Class Form18
         Application.DoEvents()
         Form24.Close()
         Form24.Cursor = Cursors.Default
-        MsgBox("在庫確定しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "在庫確定")
+        MsgBox("在庫確定しました", MsgBoxStyle.OkOnly, "在庫確定")
         Me.Enabled = True
         ' Dispose does not go through Close, so the FormClosing prompt is skipped and Form6 is
         ' enabled here instead.
