@@ -1233,7 +1233,7 @@ zz:
                 DataGridView4.Item(8, i).Value = "自費"
             ElseIf DataGridView4.Item(6, i).Value = "99" Then '削除
                 DataGridView4.Item(8, i).Value = "削除"
-                DataGridView1.Rows(i).DefaultCellStyle.BackColor = Color.LightPink
+                DataGridView4.Rows(i).DefaultCellStyle.BackColor = Color.LightPink
             Else
                 DataGridView4.Item(8, i).Value = "他"
             End If
