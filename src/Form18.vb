@@ -1010,8 +1010,8 @@ count_2:
         zaiko = cm.ExecuteScalar()
         cn.Close()
         Dim zk_kazu As Decimal = 0
+        Dim cn_k As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Try
-            Dim cn_k As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
             Dim cm_k As OleDbCommand = cn_k.CreateCommand()
             cm_k.CommandText = "SELECT SUM(Val(trim(amount))) FROM go_out WHERE knpplus=? AND in_day >=? AND in_day <=?"
             cm_k.Parameters.AddWithValue("?", knpplus & "")
@@ -1019,14 +1019,15 @@ count_2:
             cm_k.Parameters.AddWithValue("?", e_day & "")
             cn_k.Open()
             zk_kazu = CDec(cm_k.ExecuteScalar)
-            cn_k.Close()
         Catch ex As Exception
             zk_kazu = 0
+        Finally
+            cn_k.Close()
         End Try
 
         Dim dir_kazu As Decimal = 0
+        Dim cn_d As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
         Try
-            Dim cn_d As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
             Dim cm_d As OleDbCommand = cn_d.CreateCommand()
             cm_d.CommandText = "SELECT SUM(Val(trim(RPPSTMPHY.heft))*Val(trim(RPPSTMINFO.days))) FROM RPPSTMHIST INNER JOIN (RPPSTMBYOIN INNER JOIN (RPPSTMINFO INNER JOIN RPPSTMPHY ON RPPSTMINFO.infocode = RPPSTMPHY.r_infocode) ON RPPSTMBYOIN.paycode = RPPSTMINFO.r_paycode) ON RPPSTMHIST.stmcode = RPPSTMBYOIN.r_stmcode WHERE RPPSTMHIST.stmday >=?" & " and " & "RPPSTMHIST.stmday <=?" & " and Left(RPPSTMPHY.knpplus, 9) =?"
             cm_d.Parameters.AddWithValue("?", dir_day & "")
@@ -1034,9 +1035,10 @@ count_2:
             cm_d.Parameters.AddWithValue("?", knpplus & "")
             cn_d.Open()
             dir_kazu = CDec(cm_d.ExecuteScalar)
-            cn_d.Close()
         Catch ex As Exception
             dir_kazu = 0
+        Finally
+            cn_d.Close()
         End Try
         ' Str leaves a leading space in the result.
         total_sum = Str(CDec(Val(zaiko) + zk_kazu - dir_kazu))
