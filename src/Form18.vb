@@ -802,9 +802,11 @@ Public Class Form18
             Dim kikin As String = ""
             Dim yakname As String = ""
             Dim zaiko As String = ""
+            Dim bar_read As Single = 0
 
             Do While Not IsNothing(s)
-                Form32.ProgressBar1.Value += 0.5
+                bar_read += 0.5
+                Form32.ProgressBar1.Value = Fix(bar_read)
                 Application.DoEvents()
                 Sum = s.Split(",")
                 ' kikin_retu, yakname_retu and zaiko_retu must hold valid field numbers by the
