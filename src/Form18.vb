@@ -467,7 +467,7 @@ Public Class Form18
             Loop
             ' After running past the last row the next search starts from the top.
             If kensaku_gyou = DataGridView1.RowCount Then
-                MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "薬品検索")
+                MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou = 0
             End If
         End If
@@ -536,7 +536,7 @@ Public Class Form18
             End If
         Next
         If tem_kansei_ck = 0 Then
-            MsgBox("在庫入力されていません", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "一時保存")
+            MsgBox("在庫入力されていません", MsgBoxStyle.OkOnly, "一時保存")
             Exit Sub
         End If
         Dim result As MsgBoxResult
@@ -601,7 +601,7 @@ Public Class Form18
         Form24.Close()
         Form24.Cursor = Cursors.Default
         Me.Enabled = True
-        MsgBox("保存しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "一時保存")
+        MsgBox("保存しました", MsgBoxStyle.OkOnly, "一時保存")
     End Sub
 
     Private Sub Button4_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button4.Click
@@ -628,7 +628,7 @@ Public Class Form18
 
         ' Finalizing needs a count date on every row.
         If kansei_ck = 1 Then
-            MsgBox("すべて在庫入力されていません", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "在庫確定")
+            MsgBox("すべて在庫入力されていません", MsgBoxStyle.OkOnly, "在庫確定")
             Exit Sub
         End If
 
@@ -680,7 +680,7 @@ Public Class Form18
         Application.DoEvents()
         Form24.Close()
         Form24.Cursor = Cursors.Default
-        MsgBox("在庫確定しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "在庫確定")
+        MsgBox("在庫確定しました", MsgBoxStyle.OkOnly, "在庫確定")
         Me.Enabled = True
         ' Dispose does not go through Close, so the FormClosing prompt is skipped and Form6 is
         ' enabled here instead.
@@ -802,9 +802,11 @@ Public Class Form18
             Dim kikin As String = ""
             Dim yakname As String = ""
             Dim zaiko As String = ""
+            Dim bar_read As Single = 0
 
             Do While Not IsNothing(s)
-                Form32.ProgressBar1.Value += 0.5
+                bar_read += 0.5
+                Form32.ProgressBar1.Value = Fix(bar_read)
                 Application.DoEvents()
                 Sum = s.Split(",")
                 ' kikin_retu, yakname_retu and zaiko_retu must hold valid field numbers by the
@@ -1010,8 +1012,8 @@ count_2:
         zaiko = cm.ExecuteScalar()
         cn.Close()
         Dim zk_kazu As Decimal = 0
+        Dim cn_k As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Try
-            Dim cn_k As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
             Dim cm_k As OleDbCommand = cn_k.CreateCommand()
             cm_k.CommandText = "SELECT SUM(Val(trim(amount))) FROM go_out WHERE knpplus=? AND in_day >=? AND in_day <=?"
             cm_k.Parameters.AddWithValue("?", knpplus & "")
@@ -1019,14 +1021,15 @@ count_2:
             cm_k.Parameters.AddWithValue("?", e_day & "")
             cn_k.Open()
             zk_kazu = CDec(cm_k.ExecuteScalar)
-            cn_k.Close()
         Catch ex As Exception
             zk_kazu = 0
+        Finally
+            cn_k.Close()
         End Try
 
         Dim dir_kazu As Decimal = 0
+        Dim cn_d As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
         Try
-            Dim cn_d As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
             Dim cm_d As OleDbCommand = cn_d.CreateCommand()
             cm_d.CommandText = "SELECT SUM(Val(trim(RPPSTMPHY.heft))*Val(trim(RPPSTMINFO.days))) FROM RPPSTMHIST INNER JOIN (RPPSTMBYOIN INNER JOIN (RPPSTMINFO INNER JOIN RPPSTMPHY ON RPPSTMINFO.infocode = RPPSTMPHY.r_infocode) ON RPPSTMBYOIN.paycode = RPPSTMINFO.r_paycode) ON RPPSTMHIST.stmcode = RPPSTMBYOIN.r_stmcode WHERE RPPSTMHIST.stmday >=?" & " and " & "RPPSTMHIST.stmday <=?" & " and Left(RPPSTMPHY.knpplus, 9) =?"
             cm_d.Parameters.AddWithValue("?", dir_day & "")
@@ -1034,9 +1037,10 @@ count_2:
             cm_d.Parameters.AddWithValue("?", knpplus & "")
             cn_d.Open()
             dir_kazu = CDec(cm_d.ExecuteScalar)
-            cn_d.Close()
         Catch ex As Exception
             dir_kazu = 0
+        Finally
+            cn_d.Close()
         End Try
         ' Str leaves a leading space in the result.
         total_sum = Str(CDec(Val(zaiko) + zk_kazu - dir_kazu))
@@ -1233,7 +1237,7 @@ zz:
                 DataGridView4.Item(8, i).Value = "自費"
             ElseIf DataGridView4.Item(6, i).Value = "99" Then '削除
                 DataGridView4.Item(8, i).Value = "削除"
-                DataGridView1.Rows(i).DefaultCellStyle.BackColor = Color.LightPink
+                DataGridView4.Rows(i).DefaultCellStyle.BackColor = Color.LightPink
             Else
                 DataGridView4.Item(8, i).Value = "他"
             End If
