@@ -95,11 +95,14 @@ Public Class Form13
                     cmdtext = "DELETE FROM zaiko WHERE knpplus = ?"
 
                     cmd.CommandText = cmdtext
-                    cmd.Parameters.AddWithValue("?", Convert.ToString(DataGridView1.SelectedCells(0).Value))
+                    cmd.Parameters.AddWithValue("?", Convert.ToString(DataGridView1(0, DataGridView1.SelectedCells(0).RowIndex).Value))
 
                     cnn.Open()
-                    cmd.ExecuteNonQuery()
-                    cnn.Close()
+                    Try
+                        cmd.ExecuteNonQuery()
+                    Finally
+                        cnn.Close()
+                    End Try
 
                     t.Dispose()
                     cmd.Dispose()
@@ -109,7 +112,7 @@ Public Class Form13
                     Dim yakcount As Integer = DataGridView1.RowCount
                     For yakrow As Integer = 0 To yakcount - 1
                         ' Only the first grid row with the same code is removed.
-                        If DataGridView1(0, yakrow).Value = DataGridView1.SelectedCells(0).Value Then
+                        If DataGridView1(0, yakrow).Value = DataGridView1(0, DataGridView1.SelectedCells(0).RowIndex).Value Then
                             CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(yakrow)
                             Exit For
                         End If
@@ -141,7 +144,7 @@ Public Class Form13
 
             ' Column 7 holds an era date in the same "R02/04/01" form as hizuke_h, so plain string
             ' order decides. "H" sorts before "R", so any Heisei date counts as passed.
-            If DataGridView1(7, yakrow).Value <> "" Then
+            If Convert.ToString(DataGridView1(7, yakrow).Value) <> "" Then
 
                 If DataGridView1(7, yakrow).Value < hizuke_h(Now) Then
                     DataGridView1.Rows(yakrow).DefaultCellStyle.BackColor = Color.LightPink
@@ -212,12 +215,14 @@ Public Class Form13
         cnn.Open()
 
         cmd.CommandText = "SELECT Left(YAKSUB20.knpplus,9), YAKSUB20.yakname, YAKSUB20.yakunit, YAKSUB20.yakcost FROM YAKSUB20 WHERE Left(YAKSUB20.knpplus,9) = ?"
-        cmd.Parameters.AddWithValue("?", Convert.ToString(DataGridView1.SelectedCells(0).Value))
+        cmd.Parameters.AddWithValue("?", Convert.ToString(DataGridView1(0, DataGridView1.SelectedCells(0).RowIndex).Value))
 
         Dim data As String = ""
-        data = cmd.ExecuteScalar()
-
-        cnn.Close()
+        Try
+            data = cmd.ExecuteScalar()
+        Finally
+            cnn.Close()
+        End Try
 
         yaksub20_ck = data
 

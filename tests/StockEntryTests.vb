@@ -236,7 +236,9 @@ Public Class StockEntryTests
     Public Sub DeleteRemovesOnlyDrugsOutsideYaksub20()
         Dim home As String = Registered(Today)
         Dim db As String = Harness.Db(home)
-        Zaiko(db, "620001606", "ｺﾊﾙﾝ錠2mg", "10", "錠", Harness.Era(Today), "11.20", "")
+        ' コハルン has no 経過措置 date at all (NULL); サクラミン's has passed.
+        Zaiko(db, "620001606", "ｺﾊﾙﾝ錠2mg", "10", "錠", Harness.Era(Today), "11.20", Nothing)
+        Harness.Sql(db, "UPDATE zaiko SET ""limit"" = 'R01/05/01' WHERE knpplus = '620001101'")
         Harness.RunChild("StockEntryTests.Delete", home)
         Assert.Equal("620001101", Rows(db, "SELECT knpplus FROM zaiko"))
     End Sub
@@ -247,6 +249,7 @@ Public Class StockEntryTests
                   Dim grid As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView1")
                   Search(f, "", "Button3")
                   Assert.Equal("ｺﾊﾙﾝ錠2mg,ｻｸﾗﾐﾝ錠5mg", Names(grid))
+                  Assert.Equal(Drawing.Color.LightPink, grid.Rows(1).DefaultCellStyle.BackColor)
                   grid.CurrentCell = grid(0, 0)
                   Harness.Answer("Yes", "OK")
                   Harness.Click(f, "Button2")
