@@ -160,11 +160,14 @@ Public Class Form17
                 query = "DELETE FROM yakhot WHERE jan_code = ?"
 
                 cm.CommandText = query
-                cm.Parameters.AddWithValue("@jan_code", DataGridView1.SelectedCells(0).Value)
+                cm.Parameters.AddWithValue("@jan_code", DataGridView1(0, DataGridView1.SelectedCells(0).RowIndex).Value)
 
                 cn.Open()
-                cm.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cm.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
                 'リソースの解放
                 dt.Dispose()
@@ -174,7 +177,7 @@ Public Class Form17
 
                 ' Only the first grid row with the deleted code is removed.
                 For i As Integer = 0 To DataGridView1.RowCount - 1 Step 1
-                    If DataGridView1(0, i).Value = DataGridView1.SelectedCells(0).Value Then
+                    If DataGridView1(0, i).Value = DataGridView1(0, DataGridView1.SelectedCells(0).RowIndex).Value Then
                         CType(DataGridView1.DataSource, DataTable).DefaultView.Delete(i)
                         Exit For
                     End If
@@ -237,8 +240,11 @@ Public Class Form17
                     cm.CommandText = query
 
                     cn.Open()
-                    cm.ExecuteNonQuery()
-                    cn.Close()
+                    Try
+                        cm.ExecuteNonQuery()
+                    Finally
+                        cn.Close()
+                    End Try
             End Select
 
 
