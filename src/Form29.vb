@@ -84,8 +84,11 @@ Public Class Form29
             Dim com2 As String = ""
             com2 = "DELETE FROM sinki"
             cmd2.CommandText = com2
-            cmd2.ExecuteNonQuery()
-            cn2.Close()
+            Try
+                cmd2.ExecuteNonQuery()
+            Finally
+                cn2.Close()
+            End Try
             For j As Integer = 0 To DataGridView3.RowCount - 1
                 ' Removing row 0 RowCount times empties the grid after the table is cleared.
                 DataGridView3.Rows.RemoveAt(0)
@@ -222,7 +225,7 @@ Public Class Form29
     Private Sub color_ck()
 
         For i As Integer = 0 To DataGridView3.RowCount - 1
-            If DataGridView3.Item(7, i).Value <> "" Then
+            If Convert.ToString(DataGridView3.Item(7, i).Value) <> "" Then
                 ' This relies on column 7 having the same "Rnn/MM/dd" shape. Past deadlines turn
                 ' pink, today or later turns yellow, and empty ones keep the default colour.
                 If DataGridView3.Item(7, i).Value < hizuke_h(CStr(Now)) Then
