@@ -204,7 +204,7 @@ Public Class Form10
         db_amount_ck()
         If amount_ck = 1 Then Exit Sub
         If kansei_ck = 0 Then
-            MsgBox("在庫入力されていません", vbAbortRetryIgnore + vbYesNo, "薬品登録")
+            MsgBox("在庫入力されていません", MsgBoxStyle.OkOnly, "薬品登録")
             Exit Sub
         End If
         If DataGridView3.RowCount <= 0 Then
@@ -256,9 +256,9 @@ Public Class Form10
                 ' deadline stores price 0 with the deadline; otherwise the price and the deadline.
                 If DataGridView3.Item(8, i).Value = "" Then
 
-                    ' Values are positional and must match the zaiko column order; the fifth value
-                    ' is tomorrow's date in era form.
-                    stockcmd.CommandText = "INSERT INTO zaiko VALUES (?,?,?,?,?,?,?,?,?)"
+                    ' Values are positional and must match the zaiko column order, all 13 columns;
+                    ' the fifth value is tomorrow's date in era form.
+                    stockcmd.CommandText = "INSERT INTO zaiko VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?)"
                     set_params(stockcmd, DataGridView3.Item(0, i).Value, _
                         DataGridView3.Item(1, i).Value, _
                         DataGridView3.Item(2, i).Value, _
@@ -267,11 +267,11 @@ Public Class Form10
                         DataGridView3.Item(5, i).Value, _
                         "", _
                         "", _
-                        DataGridView3.Item(7, i).Value)
+                        DataGridView3.Item(7, i).Value, "", "", "", "")
 
                 ElseIf DataGridView3.Item(8, i).Value < hizuke_h(Now()) Then
                     '有効期限が切れている場合
-                    stockcmd.CommandText = "INSERT INTO zaiko VALUES (?,?,?,?,?,?,?,?,?)"
+                    stockcmd.CommandText = "INSERT INTO zaiko VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?)"
                     set_params(stockcmd, DataGridView3.Item(0, i).Value, _
                         DataGridView3.Item(1, i).Value, _
                         DataGridView3.Item(2, i).Value, _
@@ -280,11 +280,11 @@ Public Class Form10
                         "0", _
                         "", _
                         DataGridView3.Item(8, i).Value, _
-                        DataGridView3.Item(7, i).Value)
+                        DataGridView3.Item(7, i).Value, "", "", "", "")
 
                 Else
 
-                    stockcmd.CommandText = "INSERT INTO zaiko VALUES (?,?,?,?,?,?,?,?,?)"
+                    stockcmd.CommandText = "INSERT INTO zaiko VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?)"
                     set_params(stockcmd, DataGridView3.Item(0, i).Value, _
                         DataGridView3.Item(1, i).Value, _
                         DataGridView3.Item(2, i).Value, _
@@ -293,13 +293,15 @@ Public Class Form10
                         DataGridView3.Item(5, i).Value, _
                         "", _
                         DataGridView3.Item(8, i).Value, _
-                        DataGridView3.Item(7, i).Value)
+                        DataGridView3.Item(7, i).Value, "", "", "", "")
 
 
                 End If
 
                 ' Opened only after the parameters are set; both inserts share this command and
-                ' connection.
+                ' connection. A failed zaiko insert skips the tana insert and ends the loop with
+                ' the row kept.
+                Err.Clear()
                 sackConect.Open()
                 stockcmd.ExecuteNonQuery()
 
@@ -312,12 +314,13 @@ Public Class Form10
                     "", _
                     "", _
                     "")
-                stockcmd.ExecuteNonQuery()
+                If Err.Number = 0 Then stockcmd.ExecuteNonQuery()
 
 
 
 
                 sackConect.Close()
+                If Err.Number <> 0 Then Exit Do
 
                 DataGridView3.Rows.RemoveAt(i)
                 a = a - 1
@@ -331,7 +334,12 @@ Public Class Form10
         Loop
 
         Form14.Close()
-        MessageBox.Show("登録しました", "薬品登録")
+        ' The loop ends with i < a only when an insert failed.
+        If i < a Then
+            MsgBox("登録できませんでした" & vbCrLf & Err.Description, vbExclamation, "薬品登録")
+        Else
+            MessageBox.Show("登録しました", "薬品登録")
+        End If
         If DataGridView3.RowCount > 0 Then
             Me.Visible = True
             Me.Cursor = Cursors.Default
@@ -420,7 +428,7 @@ Public Class Form10
         For i = 0 To DataGridView3.RowCount - 1
             If DataGridView3.Item(2, i).Value = "" Then
                 ' Makes every row count as entered, so all of them are registered with 0.
-                DataGridView3.Item(2, i).Value = 0
+                DataGridView3.Item(2, i).Value = "0"
             End If
         Next
     End Sub
