@@ -1130,7 +1130,7 @@ count_2:
                     Dim cn_d As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
                     Dim cm_d As OleDbCommand = cn_d.CreateCommand()
                     cm_d.CommandText = "DELETE FROM zaiko WHERE knpplus = ?"
-                    cm_d.Parameters.AddWithValue("?", DataGridView1.SelectedCells(0).Value & "")
+                    cm_d.Parameters.AddWithValue("?", DataGridView1(0, DataGridView1.SelectedCells(0).RowIndex).Value & "")
                     cn_d.Open()
                     cm_d.ExecuteNonQuery()   '更新処理実行
                     cn_d.Close()
@@ -1154,7 +1154,7 @@ count_2:
         Dim cm_d As OleDbCommand = cn_d.CreateCommand()
         cn_d.Open()
         cm_d.CommandText = "SELECT Left(YAKSUB20.knpplus,9), YAKSUB20.yakname, YAKSUB20.yakunit, YAKSUB20.yakcost FROM YAKSUB20 WHERE Left(YAKSUB20.knpplus,9) = ?"
-        cm_d.Parameters.AddWithValue("?", DataGridView1.SelectedCells(0).Value & "")
+        cm_d.Parameters.AddWithValue("?", DataGridView1(0, DataGridView1.SelectedCells(0).RowIndex).Value & "")
         jouho = cm_d.ExecuteScalar   '処理実行
         cn_d.Close()
         Return jouho
