@@ -463,6 +463,7 @@ Public Class Form28
                             End If
                         End If
 
+                        Err.Clear()
                         y.Open()
                         cmd4.ExecuteNonQuery()
                         ' The same connection and command are reused for the tana row. Clear drops
@@ -474,9 +475,19 @@ Public Class Form28
                         cmd4.Parameters.AddWithValue("?", "")
                         cmd4.Parameters.AddWithValue("?", "")
                         cmd4.Parameters.AddWithValue("?", "")
-                        cmd4.ExecuteNonQuery()
+                        If Err.Number = 0 Then cmd4.ExecuteNonQuery()
 
                         y.Close()
+                        ' The tana row is written only after its zaiko row. A failed write stops
+                        ' the registration here: the row stays in the grid, and kousin and the
+                        ' success message are skipped.
+                        If Err.Number <> 0 Then
+                            Form14.Close()
+                            MsgBox("登録できませんでした" & ControlChars.CrLf & Err.Description, MsgBoxStyle.Exclamation, "薬品登録")
+                            Me.Visible = True
+                            Me.Cursor = System.Windows.Forms.Cursors.Default
+                            Exit Sub
+                        End If
 
                         Me.DataGridView3.Rows.RemoveAt(j)
                         j_end = j_end - 1

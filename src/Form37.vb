@@ -261,8 +261,8 @@ Public Class Form37
         ' parse as Decimal. The first pass mirrors each count into the draft table s_zaiko. The
         ' second pass inserts each count into zaiko and tana and drops the row from the grid.
         kansei_ck = 1
-        ' From here a failing statement is skipped and the next one runs. A failed query therefore
-        ' stops neither the loop nor the row removal.
+        ' From here a failing statement is skipped and the next one runs; a failed zaiko or tana
+        ' insert is caught after the row's writes and stops the registration.
         On Error Resume Next
         Dim j As Integer
         For j = 0 To DataGridView3.RowCount - 1
@@ -371,6 +371,7 @@ ck:
                             add_param(cmd, DataGridView3.Item(0, i).Value, DataGridView3.Item(1, i).Value, DataGridView3.Item(2, i).Value, DataGridView3.Item(3, i).Value, hizuke_h(DateAdd("d", 1, hizuke(DataGridView3.Item(9, i).Value))), DataGridView3.Item(5, i).Value, "", DataGridView3.Item(8, i).Value, DataGridView3.Item(7, i).Value, "", "", "", "")
                         End If
 
+                        Err.Clear()
                         cn.Open()
 
                         cmd.ExecuteNonQuery()
@@ -381,9 +382,18 @@ ck:
                         cmd.CommandText = "INSERT INTO tana VALUES (?,?,?,?,?)"
                         add_param(cmd, DataGridView3.Item(0, i).Value, DataGridView3.Item(1, i).Value, "", "", "")
 
-                        cmd.ExecuteNonQuery()
+                        If Err.Number = 0 Then cmd.ExecuteNonQuery()
 
                         cn.Close()
+                        ' The tana row is written only after its zaiko row. A failed write keeps
+                        ' the row and skips kousin and the success message.
+                        If Err.Number <> 0 Then
+                            Form14.Close()
+                            MsgBox("登録できませんでした" & ControlChars.CrLf & Err.Description, MsgBoxStyle.Exclamation, "薬品登録")
+                            Me.Visible = True
+                            Me.Cursor = Cursors.Default
+                            Exit Sub
+                        End If
                         ' Same removal rule as in zero_touroku: i stays and row_count shrinks.
                         DataGridView3.Rows.RemoveAt(i)
                         row_count = row_count - 1

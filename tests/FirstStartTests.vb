@@ -96,7 +96,8 @@ Public Class FirstStartTests
 
     ''' <summary>
     ''' いいえ; in Form28 空白ゼロ, 在庫CLEAR, 薬品検索, CSV取込 through Form27 (cancelled once),
-    ''' 削除, 登録; the menu comes up.
+    ''' 削除, 登録 (a failed zaiko insert stops it and keeps the row, a second 登録 ends it); the
+    ''' menu comes up.
     ''' </summary>
     Public Shared Sub Register()
         Dim csv As String = Path.Combine(Harness.Home, "zaiko.csv")
@@ -147,6 +148,13 @@ Public Class FirstStartTests
                              Type(g, 2, "1.5")
                              Harness.Answer("Yes")
                              Harness.Click(f, "Button3")
+                             Harness.Sql(Harness.StockMdb, "CREATE TRIGGER locked BEFORE INSERT ON zaiko WHEN NEW.knpplus = '620001303' BEGIN SELECT RAISE(ABORT, 'database is locked'); END")
+                             Harness.Answer("Yes", "OK")
+                             Harness.Click(f, "Button1")
+                             Assert.StartsWith("登録できませんでした", Harness.Messages.Last())
+                             Assert.Equal("620001303", g(0, 0).Value)
+                             Assert.Equal("0", Harness.Scalar(Harness.StockMdb, "SELECT shoki FROM kousin"))
+                             Harness.Sql(Harness.StockMdb, "DROP TRIGGER locked")
                              Harness.Answer("Yes", "OK")
                              Harness.Click(f, "Button1")
                          End Sub)
