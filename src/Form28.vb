@@ -823,6 +823,7 @@ Handles DataGridView3.EditingControlShowing
                 Form25.ProgressBar1.Value = Form25.ProgressBar1.Value + 0.5
                 System.Windows.Forms.Application.DoEvents()
 
+                Err.Clear()
                 Dim stArray1 As String() = line1.Split(","c)
 
                 kikin = stArray1(kikin_retu)
@@ -840,8 +841,9 @@ Handles DataGridView3.EditingControlShowing
                     nyuko = Trim(nyuko.Replace(Chr(34), ""))
                 End If
 
-                ' Lines with an empty count are skipped. db4_count is the next free row.
-                If zaiko <> "" Then
+                ' Lines with an empty count, or too few fields for the chosen columns, are
+                ' skipped. db4_count is the next free row.
+                If zaiko <> "" And Err.Number = 0 Then
                     Me.DataGridView4.Rows.Add()
                     Me.DataGridView4.Item(0, db4_count).Value = kikin
                     ' Names are converted to half-width characters to match the half-width

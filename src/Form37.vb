@@ -775,6 +775,7 @@ ck:
             Do While IsNothing(csvdatas) = False
                 Form25.ProgressBar1.Value += 0.5
                 Application.DoEvents()
+                Err.Clear()
                 col_a = csvdatas.Split(",") '１行分の配列にする
                 knpplus = col_a(kikin_retu)         '任意の列を取り出す
                 ' Codes are cut to 9 characters like the YAKSUB20 query, so csv_ck finds matches.
@@ -788,8 +789,9 @@ ck:
                     nyuko = Trim(nyuko.Replace("""", ""))
                 End If
 
-                ' Lines with a blank count are not imported.
-                If amount <> "" Then
+                ' Lines with a blank count, or too few fields for the chosen indexes, are not
+                ' imported.
+                If amount <> "" And Err.Number = 0 Then
 
                     DataGridView4.Rows.Add()
                     DataGridView4.Item(0, db4_count).Value = knpplus
