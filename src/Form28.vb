@@ -317,7 +317,7 @@ Public Class Form28
         End If
 
         If kansei_ck = 0 Then
-            MsgBox("すべての在庫入力されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品登録")
+            MsgBox("すべての在庫入力されていません", MsgBoxStyle.OkOnly, "薬品登録")
 
         ElseIf Me.DataGridView3.RowCount > 0 Then
             If MsgBox("薬品在庫登録しますか？", MsgBoxStyle.YesNo, "薬品登録") = MsgBoxResult.Yes Then
@@ -1015,7 +1015,7 @@ Handles DataGridView3.EditingControlShowing
 
             ' On reaching the last row, a message is shown and the search wraps to the top.
             If kensaku_gyou = Me.DataGridView3.RowCount Then
-                MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou = 0
             End If
         End If
@@ -1040,7 +1040,7 @@ Handles DataGridView3.EditingControlShowing
                 kensaku_gyou1 = kensaku_gyou1 + 1
             End While
             If kensaku_gyou1 = Me.DataGridView4.RowCount Then
-                MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou1 = 0
             End If
         End If
@@ -1164,7 +1164,7 @@ a:
         End If
 
         If tem_kansei_ck = 0 Then
-            MsgBox("在庫入力されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "一時保存")
+            MsgBox("在庫入力されていません", MsgBoxStyle.OkOnly, "一時保存")
 
         Else
             If MsgBox("保存してよろしいですか", MsgBoxStyle.YesNo, "一時保存") = MsgBoxResult.Yes Then
@@ -1268,7 +1268,7 @@ a:
                 Form24.Close()
                 Form24.Cursor = System.Windows.Forms.Cursors.Default
                 Me.Enabled = True
-                MsgBox("保存しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "一時保存")
+                MsgBox("保存しました", MsgBoxStyle.OkOnly, "一時保存")
             End If
 
         End If

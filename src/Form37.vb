@@ -282,7 +282,7 @@ Public Class Form37
 ck:
         If kansei_ck = 0 Then
             Dim ck_msg As String
-            ck_msg = MsgBox("すべての在庫入力されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品登録")
+            ck_msg = MsgBox("すべての在庫入力されていません", MsgBoxStyle.OkOnly, "薬品登録")
             Exit Sub
         End If
 
@@ -752,6 +752,7 @@ ck:
                     Exit While
 
                 ElseIf count = 2 Then
+                    Me.Enabled = True
                     GoTo ck
                 End If
             End While
@@ -969,7 +970,7 @@ ck:
             ' Reaching the end shows the message and wraps back to the first row.
             If kensaku_gyou = DataGridView3.RowCount Then
                 Dim ck As String
-                ck = MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                ck = MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou = 0
             End If
 
@@ -998,7 +999,7 @@ ck:
             End While
             If kensaku_gyou1 = DataGridView4.RowCount Then
                 Dim ck As String
-                ck = MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                ck = MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou1 = 0
             End If
 
@@ -1127,7 +1128,7 @@ ck_2:
 
         If tem_kansei_ck = 0 Then
             Dim ck_msg As String
-            ck_msg = MsgBox("在庫入力されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "一時保存")
+            ck_msg = MsgBox("在庫入力されていません", MsgBoxStyle.OkOnly, "一時保存")
 
             Exit Sub
         End If
@@ -1215,7 +1216,7 @@ ck_2:
 
         Me.Enabled = True
 
-        MsgBox("保存しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "一時保存")
+        MsgBox("保存しました", MsgBoxStyle.OkOnly, "一時保存")
 
     End Sub
 
