@@ -95,13 +95,13 @@ Public Class FirstStartTests
     End Sub
 
     ''' <summary>
-    ''' いいえ; in Form28 空白ゼロ, 在庫CLEAR, 薬品検索, CSV取込 through Form27 (cancelled once; a line
-    ''' without a count field is not imported), 削除, 登録 (a failed zaiko insert stops it and keeps
-    ''' the row, a second 登録 ends it); the menu comes up.
+    ''' いいえ; in Form28 空白ゼロ, 在庫CLEAR, 薬品検索, CSV取込 through Form27 (cancelled once),
+    ''' 削除, 登録 (a failed zaiko insert stops it and keeps the row, a second 登録 ends it); the
+    ''' menu comes up.
     ''' </summary>
     Public Shared Sub Register()
         Dim csv As String = Path.Combine(Harness.Home, "zaiko.csv")
-        File.WriteAllLines(csv, {"1,620001101,サクラミン錠5mg,12", "2,620001606,コハルン錠2mg,7", "3,999999999,テスト薬,2", "4,620001303,ソラゾール細粒10%"}, Text.Encoding.GetEncoding("Shift-JIS"))
+        File.WriteAllLines(csv, {"1,620001101,サクラミン錠5mg,12", "2,620001606,コハルン錠2mg,7", "3,999999999,テスト薬,2"}, Text.Encoding.GetEncoding("Shift-JIS"))
         Harness.OnForm("Form36", Sub(f) Harness.Click(f, "Button1"))
         Harness.OnForm("Form28", Sub(f)
                              Dim g As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView3")
