@@ -317,7 +317,7 @@ Public Class Form28
         End If
 
         If kansei_ck = 0 Then
-            MsgBox("すべての在庫入力されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品登録")
+            MsgBox("すべての在庫入力されていません", MsgBoxStyle.OkOnly, "薬品登録")
 
         ElseIf Me.DataGridView3.RowCount > 0 Then
             If MsgBox("薬品在庫登録しますか？", MsgBoxStyle.YesNo, "薬品登録") = MsgBoxResult.Yes Then
@@ -463,6 +463,7 @@ Public Class Form28
                             End If
                         End If
 
+                        Err.Clear()
                         y.Open()
                         cmd4.ExecuteNonQuery()
                         ' The same connection and command are reused for the tana row. Clear drops
@@ -474,9 +475,19 @@ Public Class Form28
                         cmd4.Parameters.AddWithValue("?", "")
                         cmd4.Parameters.AddWithValue("?", "")
                         cmd4.Parameters.AddWithValue("?", "")
-                        cmd4.ExecuteNonQuery()
+                        If Err.Number = 0 Then cmd4.ExecuteNonQuery()
 
                         y.Close()
+                        ' The tana row is written only after its zaiko row. A failed write stops
+                        ' the registration here: the row stays in the grid, and kousin and the
+                        ' success message are skipped.
+                        If Err.Number <> 0 Then
+                            Form14.Close()
+                            MsgBox("登録できませんでした" & ControlChars.CrLf & Err.Description, MsgBoxStyle.Exclamation, "薬品登録")
+                            Me.Visible = True
+                            Me.Cursor = System.Windows.Forms.Cursors.Default
+                            Exit Sub
+                        End If
 
                         Me.DataGridView3.Rows.RemoveAt(j)
                         j_end = j_end - 1
@@ -812,6 +823,7 @@ Handles DataGridView3.EditingControlShowing
                 Form25.ProgressBar1.Value = Form25.ProgressBar1.Value + 0.5
                 System.Windows.Forms.Application.DoEvents()
 
+                Err.Clear()
                 Dim stArray1 As String() = line1.Split(","c)
 
                 kikin = stArray1(kikin_retu)
@@ -829,8 +841,9 @@ Handles DataGridView3.EditingControlShowing
                     nyuko = Trim(nyuko.Replace(Chr(34), ""))
                 End If
 
-                ' Lines with an empty count are skipped. db4_count is the next free row.
-                If zaiko <> "" Then
+                ' Lines with an empty count, or too few fields for the chosen columns, are
+                ' skipped. db4_count is the next free row.
+                If zaiko <> "" And Err.Number = 0 Then
                     Me.DataGridView4.Rows.Add()
                     Me.DataGridView4.Item(0, db4_count).Value = kikin
                     ' Names are converted to half-width characters to match the half-width
@@ -1002,7 +1015,7 @@ Handles DataGridView3.EditingControlShowing
 
             ' On reaching the last row, a message is shown and the search wraps to the top.
             If kensaku_gyou = Me.DataGridView3.RowCount Then
-                MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou = 0
             End If
         End If
@@ -1027,7 +1040,7 @@ Handles DataGridView3.EditingControlShowing
                 kensaku_gyou1 = kensaku_gyou1 + 1
             End While
             If kensaku_gyou1 = Me.DataGridView4.RowCount Then
-                MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou1 = 0
             End If
         End If
@@ -1151,7 +1164,7 @@ a:
         End If
 
         If tem_kansei_ck = 0 Then
-            MsgBox("在庫入力されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "一時保存")
+            MsgBox("在庫入力されていません", MsgBoxStyle.OkOnly, "一時保存")
 
         Else
             If MsgBox("保存してよろしいですか", MsgBoxStyle.YesNo, "一時保存") = MsgBoxResult.Yes Then
@@ -1255,7 +1268,7 @@ a:
                 Form24.Close()
                 Form24.Cursor = System.Windows.Forms.Cursors.Default
                 Me.Enabled = True
-                MsgBox("保存しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "一時保存")
+                MsgBox("保存しました", MsgBoxStyle.OkOnly, "一時保存")
             End If
 
         End If

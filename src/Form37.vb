@@ -261,8 +261,8 @@ Public Class Form37
         ' parse as Decimal. The first pass mirrors each count into the draft table s_zaiko. The
         ' second pass inserts each count into zaiko and tana and drops the row from the grid.
         kansei_ck = 1
-        ' From here a failing statement is skipped and the next one runs. A failed query therefore
-        ' stops neither the loop nor the row removal.
+        ' From here a failing statement is skipped and the next one runs; a failed zaiko or tana
+        ' insert is caught after the row's writes and stops the registration.
         On Error Resume Next
         Dim j As Integer
         For j = 0 To DataGridView3.RowCount - 1
@@ -282,7 +282,7 @@ Public Class Form37
 ck:
         If kansei_ck = 0 Then
             Dim ck_msg As String
-            ck_msg = MsgBox("すべての在庫入力されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品登録")
+            ck_msg = MsgBox("すべての在庫入力されていません", MsgBoxStyle.OkOnly, "薬品登録")
             Exit Sub
         End If
 
@@ -371,6 +371,7 @@ ck:
                             add_param(cmd, DataGridView3.Item(0, i).Value, DataGridView3.Item(1, i).Value, DataGridView3.Item(2, i).Value, DataGridView3.Item(3, i).Value, hizuke_h(DateAdd("d", 1, hizuke(DataGridView3.Item(9, i).Value))), DataGridView3.Item(5, i).Value, "", DataGridView3.Item(8, i).Value, DataGridView3.Item(7, i).Value, "", "", "", "")
                         End If
 
+                        Err.Clear()
                         cn.Open()
 
                         cmd.ExecuteNonQuery()
@@ -381,9 +382,18 @@ ck:
                         cmd.CommandText = "INSERT INTO tana VALUES (?,?,?,?,?)"
                         add_param(cmd, DataGridView3.Item(0, i).Value, DataGridView3.Item(1, i).Value, "", "", "")
 
-                        cmd.ExecuteNonQuery()
+                        If Err.Number = 0 Then cmd.ExecuteNonQuery()
 
                         cn.Close()
+                        ' The tana row is written only after its zaiko row. A failed write keeps
+                        ' the row and skips kousin and the success message.
+                        If Err.Number <> 0 Then
+                            Form14.Close()
+                            MsgBox("登録できませんでした" & ControlChars.CrLf & Err.Description, MsgBoxStyle.Exclamation, "薬品登録")
+                            Me.Visible = True
+                            Me.Cursor = Cursors.Default
+                            Exit Sub
+                        End If
                         ' Same removal rule as in zero_touroku: i stays and row_count shrinks.
                         DataGridView3.Rows.RemoveAt(i)
                         row_count = row_count - 1
@@ -742,6 +752,7 @@ ck:
                     Exit While
 
                 ElseIf count = 2 Then
+                    Me.Enabled = True
                     GoTo ck
                 End If
             End While
@@ -765,6 +776,7 @@ ck:
             Do While IsNothing(csvdatas) = False
                 Form25.ProgressBar1.Value += 0.5
                 Application.DoEvents()
+                Err.Clear()
                 col_a = csvdatas.Split(",") '１行分の配列にする
                 knpplus = col_a(kikin_retu)         '任意の列を取り出す
                 ' Codes are cut to 9 characters like the YAKSUB20 query, so csv_ck finds matches.
@@ -778,8 +790,9 @@ ck:
                     nyuko = Trim(nyuko.Replace("""", ""))
                 End If
 
-                ' Lines with a blank count are not imported.
-                If amount <> "" Then
+                ' Lines with a blank count, or too few fields for the chosen indexes, are not
+                ' imported.
+                If amount <> "" And Err.Number = 0 Then
 
                     DataGridView4.Rows.Add()
                     DataGridView4.Item(0, db4_count).Value = knpplus
@@ -957,7 +970,7 @@ ck:
             ' Reaching the end shows the message and wraps back to the first row.
             If kensaku_gyou = DataGridView3.RowCount Then
                 Dim ck As String
-                ck = MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                ck = MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou = 0
             End If
 
@@ -986,7 +999,7 @@ ck:
             End While
             If kensaku_gyou1 = DataGridView4.RowCount Then
                 Dim ck As String
-                ck = MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                ck = MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou1 = 0
             End If
 
@@ -1115,7 +1128,7 @@ ck_2:
 
         If tem_kansei_ck = 0 Then
             Dim ck_msg As String
-            ck_msg = MsgBox("在庫入力されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "一時保存")
+            ck_msg = MsgBox("在庫入力されていません", MsgBoxStyle.OkOnly, "一時保存")
 
             Exit Sub
         End If
@@ -1203,7 +1216,7 @@ ck_2:
 
         Me.Enabled = True
 
-        MsgBox("保存しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "一時保存")
+        MsgBox("保存しました", MsgBoxStyle.OkOnly, "一時保存")
 
     End Sub
 
