@@ -813,6 +813,7 @@ Handles DataGridView3.EditingControlShowing
             Dim yakname As String = ""
             Dim zaiko As String = ""
             Dim nyuko As String = ""
+            Dim bar_read As Single = 0
             'CSVファイルのパスを指定してStreamReaderオブジェクトを取得する
             Dim sr1 As New System.IO.StreamReader(filename, _
                                                  System.Text.Encoding.GetEncoding("Shift-JIS"))
@@ -820,7 +821,8 @@ Handles DataGridView3.EditingControlShowing
             '読み込めなくなるまで繰り返す
             While Not IsNothing(line1)
 
-                Form25.ProgressBar1.Value = Form25.ProgressBar1.Value + 0.5
+                bar_read = bar_read + 0.5
+                Form25.ProgressBar1.Value = Fix(bar_read)
                 System.Windows.Forms.Application.DoEvents()
 
                 Err.Clear()

@@ -773,8 +773,10 @@ ck:
             Dim yakname As String = ""
             Dim amount As String = ""
             Dim nyuko As String = ""
+            Dim bar_read As Single = 0
             Do While IsNothing(csvdatas) = False
-                Form25.ProgressBar1.Value += 0.5
+                bar_read += 0.5
+                Form25.ProgressBar1.Value = Fix(bar_read)
                 Application.DoEvents()
                 Err.Clear()
                 col_a = csvdatas.Split(",") '１行分の配列にする
