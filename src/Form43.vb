@@ -31,22 +31,24 @@ Public Class Form43
                 If result = MsgBoxResult.Ok Then
                     Dim max_id As String = ""
                     Dim ios_id As Integer
+                    Dim cn As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
                     Try
-                        Dim cn As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
                         Dim cm As OleDbCommand = cn.CreateCommand()
 
                         cm.CommandText = "SELECT MAX(id) FROM b_class"
                         cn.Open()
 
-                        max_id = cm.ExecuteScalar()
+                        max_id = Convert.ToString(cm.ExecuteScalar())
 
                         cn.Close()
                     Catch Ex As Exception
-                        max_id = ""
+                        cn.Close()
+                        MsgBox("登録できませんでした" & vbCrLf & Ex.Message, , "登録")
+                        Exit Sub
                     End Try
 
-                    ' Only a maximum of exactly "98" stops registration. An empty table or any
-                    ' failure in the query leaves max_id empty, so numbering then starts at 50.
+                    ' Only a maximum of exactly "98" stops registration. An empty table leaves
+                    ' max_id empty, so numbering then starts at 50.
                     If max_id = "98" Then
                         MsgBox("登録数上限のため登録できません", , "登録")
                         Exit Sub
@@ -78,17 +80,21 @@ Public Class Form43
             End If
         End If
         If RadioButton2.Checked = True Then                 '編集
-            If TextBox1.Text <> "" Then
+            ' Only a row picked in the grid is renamed; the selection is cleared on entering
+            ' this mode and after each save.
+            If TextBox1.Text <> "" And DataGridView1.SelectedCells.Count = 0 Then
+                ErrorProvider1.SetError(DataGridView1, "選択してください")
+                TextBox1.Select()
+            ElseIf TextBox1.Text <> "" Then
                 Dim result As MsgBoxResult = MsgBox("修正しますか", MsgBoxStyle.OkCancel, "修正")
                 If result = MsgBoxResult.Ok Then
-                    Dim dt As DataTable = DataGridView1.DataSource
-                    ' The grid row index is used as the table row index, so the grid must keep the
-                    ' table's row order.
-                    dt.Rows(DataGridView1.CurrentRow.Index)("b_name") = TextBox1.Text
+                    ' The row is taken from the grid row itself, which stays right after a sort.
+                    CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row("b_name") = TextBox1.Text
                     db_save()
                     db1_yomikomi()
                     TextBox1.Text = ""
                     TextBox1.Select()
+                    DataGridView1.ClearSelection()
                 End If
             Else
                 ErrorProvider1.SetError(TextBox1, "入力してください")
@@ -111,10 +117,11 @@ Public Class Form43
                 cm.Parameters.AddWithValue("@zaikei", Convert.ToString(DataGridView1(0, DataGridView1.CurrentRow.Index).Value))
 
                 cn.Open()
-
-                get_id = cm.ExecuteScalar()
-
-                cn.Close()
+                Try
+                    get_id = cm.ExecuteScalar()
+                Finally
+                    cn.Close()
+                End Try
 
                 If get_id <> "" Then
                     MsgBox("この分類は使用中のため削除できません", , "削除")
@@ -122,10 +129,10 @@ Public Class Form43
                 Else
                     result = MsgBox("削除しますか", MsgBoxStyle.OkCancel, "削除")
                     If result = MsgBoxResult.Ok Then
-                        Dim dt As DataTable = DataGridView1.DataSource
                         ' Delete only marks the row as Deleted, so db_save can still read its
-                        ' original ID.
-                        dt.Rows(DataGridView1.CurrentRow.Index).Delete()
+                        ' original ID. The row is taken from the grid row itself, which stays
+                        ' right after a sort.
+                        CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Delete()
                         db_save()
                         db1_yomikomi()
                         TextBox1.Text = ""
@@ -199,8 +206,11 @@ Public Class Form43
 
             cm.CommandText = querystring
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         Next
         dt.Dispose()
         cm.Dispose()

@@ -227,18 +227,32 @@ Public Class ListTests
                       Harness.Answer("OK")
                       Harness.Click(f, "Button2")
                       Assert.Equal("医療用品", CStr(g(1, 1).Value))
-                      ' 削除: one in use (B00000001 is in 50) stays, an unused one goes
-                      Harness.Ctl(Of RadioButton)(f, "RadioButton3").Checked = True
+                      ' a name typed with no row picked renames none; after a sort (a header click)
+                      ' the row picked is the one renamed
+                      name.Text = "医薬部外品"
+                      Harness.Click(f, "Button2")
+                      Assert.Equal("選択してください", Mark(f, "DataGridView1"))
+                      g.Sort(g.Columns(1), ComponentModel.ListSortDirection.Ascending)
+                      Assert.Equal({"医療用品", "衛生材料"}, Column(g, 1))
                       ClickRow(g, 0)
                       ClickRow(g, 0)
+                      name.Text = "医療材料"
                       Harness.Answer("OK")
                       Harness.Click(f, "Button2")
-                      Assert.Equal("この分類は使用中のため削除できません", Harness.Messages.Last())
+                      Assert.Equal({"衛生材料", "医療材料"}, Column(g, 1))
+                      ' 削除 after a sort: one in use (B00000001 is in 50) stays, an unused one goes
+                      Harness.Ctl(Of RadioButton)(f, "RadioButton3").Checked = True
+                      g.Sort(g.Columns(1), ComponentModel.ListSortDirection.Ascending)
+                      ClickRow(g, 1)
                       ClickRow(g, 1)
                       Harness.Answer("OK")
                       Harness.Click(f, "Button2")
+                      Assert.Equal("この分類は使用中のため削除できません", Harness.Messages.Last())
+                      ClickRow(g, 0)
+                      Harness.Answer("OK")
+                      Harness.Click(f, "Button2")
                       Assert.Equal("削除しますか", Harness.Messages.Last())
-                      Assert.Equal(1, g.RowCount)
+                      Assert.Equal({"衛生材料"}, Column(g, 1))
                       ' none past 98
                       Harness.Sql(Harness.StockMdb, "INSERT INTO b_class VALUES ('98','上限','','','')")
                       Harness.Ctl(Of RadioButton)(f, "RadioButton1").Checked = True
