@@ -181,7 +181,7 @@ Public Class Form44
 
             ' Cells are read by zaiko column position: 0 code, 1 name, 3 unit, 5 selling price, 6
             ' purchase price, 8 category code. Label2 keeps the code as the key for every later
-            ' UPDATE and DELETE.
+            ' UPDATE.
             Label2.Text = DataGridView3.SelectedCells(0).Value
             TextBox2.Text = DataGridView3.SelectedCells(1).Value
             TextBox3.Text = DataGridView3.SelectedCells(3).Value
@@ -244,18 +244,19 @@ Public Class Form44
             End If
 
             ''zaiko
-            Dim dataTable As System.Data.DataTable
-            dataTable = DirectCast(DataGridView3.DataSource, System.Data.DataTable)
+            Dim dataRow As System.Data.DataRow
+            dataRow = DirectCast(DataGridView3.CurrentRow.DataBoundItem, System.Data.DataRowView).Row
 
             ' Edits go into the bound DataTable so db_save sees the row as Modified; db_save
-            ' writes only Modified and Deleted rows.
-            dataTable.Rows(DataGridView3.CurrentRow.Index).Item("yakname") = TextBox2.Text
-            dataTable.Rows(DataGridView3.CurrentRow.Index).Item("yakunit") = TextBox3.Text
-            dataTable.Rows(DataGridView3.CurrentRow.Index).Item("yakcost") = TextBox4.Text
-            dataTable.Rows(DataGridView3.CurrentRow.Index).Item("s_cost") = TextBox5.Text
-            dataTable.Rows(DataGridView3.CurrentRow.Index).Item("zaikei") = no_bunrui_bangou(ComboBox1.Text)
+            ' writes only Modified and Deleted rows. The row is taken from the grid row itself,
+            ' which stays right after a sort.
+            dataRow.Item("yakname") = TextBox2.Text
+            dataRow.Item("yakunit") = TextBox3.Text
+            dataRow.Item("yakcost") = TextBox4.Text
+            dataRow.Item("s_cost") = TextBox5.Text
+            dataRow.Item("zaikei") = no_bunrui_bangou(ComboBox1.Text)
             ' The grid may hold the current row in an edit; ending it makes the row Modified.
-            dataTable.Rows(DataGridView3.CurrentRow.Index).EndEdit()
+            dataRow.EndEdit()
 
             Call db_save()
 
@@ -346,7 +347,12 @@ Public Class Form44
             End If
 
             ''zaiko
-            DirectCast(DataGridView3.DataSource, System.Data.DataTable).Rows(DataGridView3.CurrentRow.Index).Delete()
+            ' The selected row is deleted, whether picked by a click or found by the search, and
+            ' its own code is the yakhot key.
+            Dim dataRow As System.Data.DataRow
+            dataRow = DirectCast(DataGridView3.SelectedCells(0).OwningRow.DataBoundItem, System.Data.DataRowView).Row
+            Dim knpplus As String = dataRow("knpplus").ToString()
+            dataRow.Delete()
             ' Delete on a row loaded by Fill only marks it Deleted; db_save turns the mark into a
             ' DELETE on zaiko. Only zaiko and yakhot rows are removed; tana and go_out are left as
             ' they are.
@@ -364,7 +370,7 @@ Public Class Form44
             sql_sire = "DELETE FROM yakhot WHERE knpplus = ?"
 
             oleDbCommand_sire.CommandText = sql_sire
-            oleDbCommand_sire.Parameters.AddWithValue("?", Label2.Text)
+            oleDbCommand_sire.Parameters.AddWithValue("?", knpplus)
 
             oleDbConnection_sire.Open()
             oleDbCommand_sire.ExecuteNonQuery()
@@ -636,6 +642,7 @@ Public Class Form44
         Do While kensaku_gyou < DataGridView3.RowCount
             ' Like treats *, ?, # and [ ] in the search text as pattern characters, not literals.
             If (DataGridView3.Item(1, kensaku_gyou).Value Like "*" & henkan_moji & "*") Or (DataGridView3.Item(1, kensaku_gyou).Value Like "*" & henkan_moji2 & "*") Then
+                DataGridView3.ClearSelection()
                 DataGridView3.Rows(kensaku_gyou).Selected = True
                 DataGridView3.FirstDisplayedScrollingRowIndex = kensaku_gyou
                 kensaku_gyou += 1
@@ -647,9 +654,7 @@ Public Class Form44
         ' This also holds when the hit was on the last row, so the message then follows a
         ' successful match and the next press starts over.
         If kensaku_gyou = DataGridView3.RowCount Then
-            ' AbortRetryIgnore (2) Or YesNo (4) gives 6, the Retry/Cancel button set; the answer
-            ' is not used.
-            MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+            MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
             kensaku_gyou = 0
         End If
 

@@ -270,7 +270,8 @@ Public Class ListTests
     Public Sub NonListedMaster()
         Dim home As String = Prepare()
         Dim db As String = Harness.Db(home)
-        Harness.Sql(db, "INSERT INTO zaiko VALUES ('B00000002','ｱﾙｺｰﾙ綿','3','箱',?,'250','150','','51','','','','')", D(60))
+        Harness.Sql(db, "INSERT INTO b_class VALUES ('52','消毒用品','','','')")
+        Harness.Sql(db, "INSERT INTO zaiko VALUES ('B00000002','ｱﾙｺｰﾙ綿','3','箱',?,'250','150','','52','','','','')", D(60))
         Harness.Sql(db, "INSERT INTO yakhot VALUES ('4900000000028','B00000002','ｱﾙｺｰﾙ綿','1','箱','150','250','')")
         Harness.RunChild("ListTests.NonListedScenario", home)
         Assert.Equal("ｶﾞｰｾﾞ20枚入|箱|550|380|51", Harness.Scalar(db, "SELECT yakname || '|' || yakunit || '|' || yakcost || '|' || s_cost || '|' || zaikei FROM zaiko WHERE knpplus = 'B00000001'"))
@@ -288,8 +289,10 @@ Public Class ListTests
                       Dim f As Form = Harness.WaitForm("Form44")
                       Dim g As DataGridView = Grid(f, "DataGridView3")
                       Assert.Equal({"B00000001", "B00000002"}, Column(g, 0))
-                      ClickRow(g, 0)
-                      ClickRow(g, 0)
+                      ' after a sort (a header click) the clicked row is the one edited
+                      g.Sort(g.Columns(1), ComponentModel.ListSortDirection.Ascending)
+                      Assert.Equal({"B00000002", "B00000001"}, Column(g, 0))
+                      ClickRow(g, 1)
                       Dim boxes() As String = {"TextBox2", "TextBox3", "TextBox4", "TextBox5"}
                       Assert.Equal({"ｶﾞｰｾﾞ10枚入", "袋", "300", "200"}, boxes.Select(Function(b) Harness.Ctl(Of TextBox)(f, b).Text))
                       Assert.Equal("衛生材料", Harness.Ctl(Of ComboBox)(f, "ComboBox1").Text)
@@ -306,12 +309,12 @@ Public Class ListTests
                       Harness.Answer("OK")
                       Harness.Click(f, "Button3")
                       Assert.Equal("修正しますか", Harness.Messages.Last())
-                      ' 削除 mode
+                      ' 削除 mode: the row found by 商品検索 goes, with its yakhot row
                       Harness.Ctl(Of RadioButton)(f, "RadioButton2").Checked = True
-                      Assert.Equal({"B00000002", "B00000001"}, Column(g, 0))
-                      ClickRow(g, 0)
-                      ClickRow(g, 0)
-                      Harness.Answer("OK")
+                      Assert.Equal({"B00000001", "B00000002"}, Column(g, 0))
+                      Harness.Ctl(Of TextBox)(f, "TextBox1").Text = "ｱﾙｺｰﾙ"
+                      Harness.Answer("OK", "OK")
+                      Harness.Click(f, "Button1")
                       Harness.Click(f, "Button3")
                       Assert.Equal({"B00000001"}, Column(g, 0))
                       Harness.Answer("Yes")
