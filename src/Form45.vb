@@ -80,6 +80,7 @@ Public Class Form45
             ' wait cursor showing.
             Me.Cursor = Cursors.WaitCursor '砂時計
             DataGridView1.Columns.Clear()
+            knp = ""
             '半角変換
             Dim s As String = StrConv(TextBox1.Text, vbNarrow)
             Dim s_hatch As String = ""
@@ -403,9 +404,9 @@ Public Class Form45
         TextBox1.Text = ""
         DataGridView1.Columns.Clear()
         DataGridView2.Columns.Clear()
-        DateTimePicker1.Value = Format(Now, "yyyy/MM/01")
-        DateTimePicker1.MaxDate = DateTimePicker2.Value
         DateTimePicker2.Value = Now
+        DateTimePicker1.MaxDate = DateTimePicker2.Value
+        DateTimePicker1.Value = Format(Now, "yyyy/MM/01")
         RadioButton1.Checked = True
         TextBox1.Select()
     End Sub

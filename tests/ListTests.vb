@@ -345,6 +345,22 @@ Public Class ListTests
                       Assert.Equal({D(5), D(20)}, Column(g, 3))
                       Harness.Answer("Yes", "OK")
                       Harness.Click(f, "Button4")
+                      ' a new search drops the pick until a row of the new list is clicked
+                      Harness.Ctl(Of TextBox)(f, "TextBox1").Text = "ｿﾗｿﾞ"
+                      Harness.Click(f, "Button1")
+                      Harness.Click(f, "Button3")
+                      Assert.Equal({D(5), D(15), D(20)}, Column(g, 3))
+                      ClickRow(Grid(f, "DataGridView1"), 0)
+                      ClickRow(Grid(f, "DataGridView1"), 0)
+                      Harness.Click(f, "Button3")
+                      Assert.Equal({D(15)}, Column(g, 3))
+                      ' CLEAR once the end is last month and the start picker took it as its limit
+                      Dim start As DateTimePicker = Harness.Ctl(Of DateTimePicker)(f, "DateTimePicker1")
+                      start.Value = New Date(Today.Year, Today.Month, 1).AddMonths(-1)
+                      Harness.Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = start.Value
+                      GetType(Control).GetMethod("OnMouseHover", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(start, {EventArgs.Empty})
+                      Harness.Click(f, "Button5")
+                      Assert.Equal(New Date(Today.Year, Today.Month, 1), start.Value)
                       Harness.Answer("Yes")
                       Harness.Click(f, "Button2")
                       Assert.True(menu.Enabled)
