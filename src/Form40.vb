@@ -268,8 +268,8 @@ Public Class Form40
 
             Dim stmday As String = ""
 
+            Dim dbczaiko As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
             Try
-                Dim dbczaiko As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
                 Dim cmd9 As OleDbCommand = dbczaiko.CreateCommand()
                 cmd9.CommandText = "SELECT RPPSTMHIST.stmday FROM RPPSTMHIST INNER JOIN (RPPSTMBYOIN INNER JOIN (RPPSTMPHY INNER JOIN RPPSTMINFO ON RPPSTMPHY.r_infocode = RPPSTMINFO.infocode) ON RPPSTMBYOIN.paycode = RPPSTMINFO.r_paycode) ON RPPSTMHIST.stmcode = RPPSTMBYOIN.r_stmcode WHERE RPPSTMHIST.stmday >= ?" & _
                 " and RPPSTMHIST.stmday <= ?" & _
@@ -281,10 +281,11 @@ Public Class Form40
 
                 dbczaiko.Open()
                 stmday = cmd9.ExecuteScalar()
-                dbczaiko.Close()
 
             Catch ex As Exception
                 stmday = ""
+            Finally
+                dbczaiko.Close()
             End Try
 
             ' Any dispensing record in the chosen period means the item is not dead stock. An
@@ -370,7 +371,7 @@ Public Class Form40
             csv_folder = disp_folder
             MessageBox.Show(disp_folder & " が選択されました。")
             IniFileWrite("RPP_stock", "csv_folder", csv_folder, documentPath)
-            csv_filename = csv_folder & "\stock(" & Format(Now, "yyyy年MM月dd日") & ").csv"
+            csv_filename = csv_folder & "\dead_stock(" & Format(Now, "yyyy年MM月dd日") & ").csv"
 
         End If
     End Sub
@@ -464,7 +465,7 @@ Public Class Form40
 
             ' After reaching the last row, the next search starts again from the top.
             If kensaku_gyou = DataGridView1.RowCount Then
-                MsgBox("最終行まで検索しました", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "薬品検索")
+                MsgBox("最終行まで検索しました", MsgBoxStyle.OkOnly, "薬品検索")
                 kensaku_gyou = 0
             End If
         End If
@@ -496,8 +497,8 @@ Public Class Form40
         '出庫データの抽出
         Dim tun As String = "0"
 
+        Dim dbc5 As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Try
-            Dim dbc5 As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
             Dim cmd5 As OleDbCommand = dbc5.CreateCommand()
             cmd5.CommandText = "SELECT SUM(Val(amount)) FROM go_out WHERE knpplus = ? AND in_day >= ? AND in_day <= ?"
             cmd5.Parameters.AddWithValue("@knpplus", If(knpplus, ""))
@@ -505,10 +506,11 @@ Public Class Form40
             cmd5.Parameters.AddWithValue("@e_day", If(e_day, ""))
             dbc5.Open()
             tun = cmd5.ExecuteScalar()
-            dbc5.Close()
 
         Catch ex As Exception
             tun = "0"
+        Finally
+            dbc5.Close()
         End Try
 
         tanasagaku = tun
@@ -525,26 +527,29 @@ Public Class Form40
 
         Dim bunrui As String = ""
         Dim sr As New System.IO.StreamReader(Form6.dir_csv, System.Text.Encoding.GetEncoding("Shift-JIS"))
-        Dim s1 As String = sr.ReadLine
+        Try
+            Dim s1 As String = sr.ReadLine
 
-        While IsNothing(s1) <> True
+            While IsNothing(s1) <> True
 
-            Dim re As String() = s1.Split(",")
-            Dim val2 As String = (re(2))
-            val2 = val2.Replace("""", "")
+                Dim re As String() = s1.Split(",")
+                Dim val2 As String = (re(2))
+                val2 = val2.Replace("""", "")
 
-            Dim val16 As String = (re(13))
-            val16 = val16.Replace("""", "")
+                Dim val16 As String = (re(13))
+                val16 = val16.Replace("""", "")
 
-            If knppus = val2 Then
-                bunrui = val16
+                If knppus = val2 Then
+                    bunrui = val16
 
-                Exit While
-            End If
-            s1 = sr.ReadLine
+                    Exit While
+                End If
+                s1 = sr.ReadLine
 
-        End While
-        sr.Close()
+            End While
+        Finally
+            sr.Close()
+        End Try
         kubun = bunrui
 
     End Function
