@@ -427,20 +427,21 @@ Public Class Form11
         on_nyuka_day = cm1.ExecuteScalar()
         cn1.Close()
         tanasagaku = "0"
+        Dim cn As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Try
-            Dim cn As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
             Dim cm As OleDbCommand = cn.CreateCommand()
             cm.CommandText = "SELECT SUM(Val(amount)) FROM go_out WHERE knpplus=?" & _
-                             ",in_day>=?" & _
-                             ",in_day<=?"
+                             " AND in_day>=?" & _
+                             " AND in_day<=?"
             cm.Parameters.AddWithValue("@knpplus", knpplus & "")
             cm.Parameters.AddWithValue("@s_day", s_day & "")
             cm.Parameters.AddWithValue("@e_day", e_day & "")
             cn.Open()
             tanasagaku = cm.ExecuteScalar()
-            cn.Close()
         Catch ex As Exception
             tanasagaku = "0"
+        Finally
+            cn.Close()
         End Try
     End Function
 
@@ -450,29 +451,31 @@ Public Class Form11
         Dim stValue_tp As String
         kubun = ""
         Dim read_csv1 As New System.IO.StreamReader(Form6.dir_csv, System.Text.Encoding.GetEncoding("Shift-JIS"))
+        Try
+            csv_data_kub = read_csv1.ReadLine
 
-        csv_data_kub = read_csv1.ReadLine
+            While IsNothing(csv_data_kub) = False
+                Dim csv_fields() As String = csv_data_kub.Split(","c)
+                knppus_tp = csv_fields(2)
+                knppus_tp = knppus_tp.Replace("""", "")
+                stValue_tp = csv_fields(13)
+                stValue_tp = stValue_tp.Replace("""", "")
 
-        While IsNothing(csv_data_kub) = False
-            Dim csv_fields() As String = csv_data_kub.Split(","c)
-            knppus_tp = csv_fields(2)
-            knppus_tp = knppus_tp.Replace("""", "")
-            stValue_tp = csv_fields(13)
-            stValue_tp = stValue_tp.Replace("""", "")
+                ' Returns field 13 of the first line whose field 2, with quotes stripped, equals the
+                ' code, or "" if no line matches.
+                If knppus = knppus_tp Then
+                    kubun = stValue_tp
+                    Exit While
 
-            ' Returns field 13 of the first line whose field 2, with quotes stripped, equals the
-            ' code, or "" if no line matches.
-            If knppus = knppus_tp Then
-                kubun = stValue_tp
-                Exit While
+                Else
+                    csv_data_kub = read_csv1.ReadLine
 
-            Else
-                csv_data_kub = read_csv1.ReadLine
+                End If
 
-            End If
-
-        End While
-        read_csv1.Close()
+            End While
+        Finally
+            read_csv1.Close()
+        End Try
     End Function
     ''' <summary>
     ''' Returns the name of the first b_class row whose id matches, or "" so the caller falls back
