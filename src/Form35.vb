@@ -93,8 +93,8 @@ Public Class Form35
 
         Dim sum_rpp2 As Decimal
         sum_rpp2 = 0
+        Dim conx2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
         Try
-            Dim conx2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
             Dim command_x2 As OleDbCommand
             command_x2 = conx2.CreateCommand()
             ' Dates are compared as text in era form, so an "H" start date sorts before any "R"
@@ -112,9 +112,10 @@ Public Class Form35
             ' SUM over no rows returns DBNull, which fails the cast; the Catch then counts the
             ' item as zero.
             sum_rpp2 = CType(command_x2.ExecuteScalar(), Decimal)
-            conx2.Close()
         Catch ex As Exception
             sum_rpp2 = 0
+        Finally
+            conx2.Close()
         End Try
 
         Return Str(sum_rpp2)
@@ -137,8 +138,8 @@ Public Class Form35
 
         Dim sum_goout2 As Decimal
         sum_goout2 = 0
+        Dim conx2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Try
-            Dim conx2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
             Dim command_x2 As OleDbCommand
             command_x2 = conx2.CreateCommand()
             command_x2.CommandText = ("SELECT SUM(Val(trim(amount))) FROM go_out WHERE knpplus=? " & "AND in_day >=? AND in_day <=?")
@@ -148,9 +149,10 @@ Public Class Form35
             command_x2.Parameters.AddWithValue("e_day", e_day)
             conx2.Open()
             sum_goout2 = CType(command_x2.ExecuteScalar(), Decimal)
-            conx2.Close()
         Catch ex As Exception
             sum_goout2 = 0
+        Finally
+            conx2.Close()
         End Try
 
         Return Str(sum_goout2)
@@ -188,8 +190,8 @@ Public Class Form35
         command_x3.Dispose()
         conx3.Close()
 
+        Dim conx2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
         Try
-            Dim conx2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.stock_mdb)
             Dim command_x2 As OleDbCommand
             command_x2 = conx2.CreateCommand()
             command_x2.CommandText = ("SELECT SUM(Val(trim(amount))) FROM go_out WHERE knpplus=? " & "AND in_day >=? AND in_day <=?")
@@ -198,13 +200,14 @@ Public Class Form35
             command_x2.Parameters.AddWithValue("e_day", e_day)
             conx2.Open()
             sum_goout2 = CType(command_x2.ExecuteScalar(), Decimal)
-            conx2.Close()
         Catch ex As Exception
             sum_goout2 = 0
+        Finally
+            conx2.Close()
         End Try
 
+        Dim conx4 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
         Try
-            Dim conx4 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Form6.dir_mdb)
             Dim command_x4 As OleDbCommand
             command_x4 = conx4.CreateCommand()
             command_x4.CommandText = ("SELECT SUM(Val(trim(RPPSTMPHY.heft))*Val(trim(RPPSTMINFO.days))) " & _
@@ -216,9 +219,10 @@ Public Class Form35
             command_x4.Parameters.AddWithValue("knpplus", knpplus)
             conx4.Open()
             sum_rpp_su = CType(command_x4.ExecuteScalar(), Decimal)
-            conx4.Close()
         Catch ex As Exception
             sum_rpp_su = 0
+        Finally
+            conx4.Close()
         End Try
 
         ' Val reads only the leading number of the stored text, so a blank or non-numeric amount
@@ -232,6 +236,7 @@ Public Class Form35
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim i As Integer
+        Me.Enabled = False
         For i = 0 To DataGridView1.RowCount - 1
             ' Trim removes the leading space Str leaves on non-negative results.
             DataGridView1(6, i).Value = Trim(total_sum(DataGridView1(0, i).Value, hizuke_h(DateTimePicker1.Value)))
@@ -239,6 +244,7 @@ Public Class Form35
             ' window painting.
             Application.DoEvents()
         Next
+        Me.Enabled = True
 
     End Sub
 
