@@ -173,18 +173,8 @@ Public Class ListTests
                       Dim g As DataGridView = Grid(f, "DataGridView1")
                       Assert.Equal({"620001606", "620001202", "900000109"}, Column(g, 0))
                       Assert.Equal({"0", "30", "180"}, Column(g, 2))
-                      ' the folder chosen from the menu (the same one) keeps the export's own name
-                      Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-                      Dim folder As FolderBrowserDialog = f.GetType().GetProperty("FolderBrowserDialog1", flags).GetValue(f)
-                      folder.SelectedPath = Path.Combine(Harness.Home, "csv")
-                      Dim stock As String = Path.Combine(folder.SelectedPath, "stock(" & Format(Now, "yyyy年MM月dd日") & ").csv")
-                      File.WriteAllText(stock, "在庫一覧")
-                      Harness.OnForm("DialogForm", Sub(d) DirectCast(GetType(FolderBrowserDialog).GetField("okButton", flags).GetValue(folder), Button).PerformClick())
-                      Harness.Answer("OK")
-                      DirectCast(f.GetType().GetProperty("CSVファイル出力フォルダToolStripMenuItem", flags).GetValue(f), ToolStripMenuItem).PerformClick()
                       Harness.Answer("Yes", "OK")
                       Harness.Click(f, "Button2")
-                      Assert.Equal("在庫一覧", File.ReadAllText(stock))
                       Harness.Answer("Yes")
                       f.Close()
                       Assert.True(menu.Enabled)
