@@ -374,9 +374,10 @@ Public Class Form3
 
             If CheckBox1.Checked = False Then
 
-                Dim a As Decimal = TextBox2.Text
+                Dim a As Decimal = Val(TextBox2.Text)
                 Dim b As Decimal = TextBox3.Text
-                ' Example: TextBox2 "101" and TextBox3 "20" show "121".
+                ' Example: TextBox2 "101" and TextBox3 "20" show "121". An empty TextBox2 (no
+                ' z_day) counts as 0.
                 Dim num_get_all As String = a + b
 
                 TextBox4.Text = num_get_all
@@ -390,8 +391,8 @@ Public Class Form3
                         Dim Connection11 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Form6.stock_mdb)
                         Dim Command11 As OleDbCommand = Connection11.CreateCommand
                         Command11.CommandText = "SELECT z_day FROM zaiko WHERE knpplus = ?"
-                        ' The code is re-read from the selected grid row, not from knp.
-                        Command11.Parameters.AddWithValue("?", DataGridView1.SelectedCells(0).Value.ToString())
+                        ' The loaded drug is booked: knp and the labels, not the row selected now.
+                        Command11.Parameters.AddWithValue("?", knp)
 
                         Dim day_get11 As String = ""
 
@@ -417,11 +418,11 @@ Public Class Form3
                         ' go_out and all_go_out receive the same five values on separate
                         ' connections. A failure between them leaves only the go_out row.
                         Command8.CommandText = "INSERT INTO go_out VALUES (?,?,?,?,?)"
-                        Command8.Parameters.AddWithValue("?", DataGridView1.SelectedCells(0).Value.ToString())
-                        Command8.Parameters.AddWithValue("?", StrConv(DataGridView1.SelectedCells(1).Value, VbStrConv.Narrow))
+                        Command8.Parameters.AddWithValue("?", knp)
+                        Command8.Parameters.AddWithValue("?", StrConv(Label1.Text, VbStrConv.Narrow))
                         Command8.Parameters.AddWithValue("?", TextBox3.Text)
                         Command8.Parameters.AddWithValue("?", daystr)
-                        Command8.Parameters.AddWithValue("?", DataGridView1.SelectedCells(2).Value.ToString())
+                        Command8.Parameters.AddWithValue("?", Label5.Text)
 
                         Connection8.Open()
                         Command8.ExecuteNonQuery()
@@ -431,17 +432,17 @@ Public Class Form3
                         Dim Command12 As OleDbCommand = Connection12.CreateCommand
 
                         Command12.CommandText = "INSERT INTO all_go_out VALUES (?,?,?,?,?,"""","""","""","""","""")"
-                        Command12.Parameters.AddWithValue("?", DataGridView1.SelectedCells(0).Value.ToString())
-                        Command12.Parameters.AddWithValue("?", StrConv(DataGridView1.SelectedCells(1).Value, VbStrConv.Narrow))
+                        Command12.Parameters.AddWithValue("?", knp)
+                        Command12.Parameters.AddWithValue("?", StrConv(Label1.Text, VbStrConv.Narrow))
                         Command12.Parameters.AddWithValue("?", TextBox3.Text)
                         Command12.Parameters.AddWithValue("?", daystr)
-                        Command12.Parameters.AddWithValue("?", DataGridView1.SelectedCells(2).Value.ToString())
+                        Command12.Parameters.AddWithValue("?", Label5.Text)
 
                         Connection12.Open()
                         Command12.ExecuteNonQuery()
                         Connection12.Close()
 
-                        Form6.sinki_dell(DataGridView1.SelectedCells(0).Value)
+                        Form6.sinki_dell(knp)
 
                         MsgBox("在庫更新しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "在庫入力")
 
@@ -703,7 +704,8 @@ Public Class Form3
     ''' </summary>
     Private Sub TextBox3_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
         If e.KeyCode = Keys.Enter Then
-            If TextBox3.Text <> "" Then
+            ' Text that is no number, such as a lone "-", is left for 保存 to report.
+            If Decimal.TryParse(TextBox3.Text, Nothing) Then
                 If TextBox2.Text <> "" Then
                     Dim a As Decimal = TextBox2.Text
                     Dim b As Decimal = TextBox3.Text
@@ -749,6 +751,7 @@ Public Class Form3
         TextBox2.Text = ""
         TextBox3.Text = ""
         TextBox4.Text = ""
+        TextBox3.Enabled = False
 
         TextBox1.Focus()
 
@@ -1364,7 +1367,7 @@ Public Class Form3
                 Dim i As Integer = 0
                 Dim num_syou_all As Decimal = 0
                 For i = 0 To DataGridView2.RowCount - 1
-                    num_syou_all = num_syou_all + Val(DataGridView2(3, i).Value) * Val(DataGridView2(5, i).Value)
+                    num_syou_all = num_syou_all + Math.Round(Val(DataGridView2(3, i).Value) * Val(DataGridView2(5, i).Value), 2)
                 Next
 
                 '消費されている分を差し引いた数

@@ -23,7 +23,8 @@ Public Class Form7
     End Sub
     Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
         If e.KeyCode = Keys.Enter Then
-            If Not TextBox3.Text = "" Then
+            ' Text that is no number, such as a lone "-", is left for 確定 to report.
+            If Decimal.TryParse(TextBox3.Text, Nothing) Then
                 Dim desu_now As Decimal = TextBox2.Text
                 Dim desu_zaiko As Decimal = TextBox3.Text
                 TextBox4.Text = desu_now + desu_zaiko

@@ -64,6 +64,12 @@ Public Class StockEntryTests
         Application.DoEvents()
     End Sub
 
+    Private Shared Sub Enter(ByVal box As TextBox, ByVal text As String)
+        box.Text = text
+        box.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+        Application.DoEvents()
+    End Sub
+
     Private Shared Function Rows(ByVal db As String, ByVal sql As String, ByVal ParamArray values() As Object) As String
         Return String.Join(";", Harness.Sql(db, sql, values).Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
     End Function
@@ -76,11 +82,15 @@ Public Class StockEntryTests
         ' Stored full-width, as the first registration stores YAKSUB20's names.
         Zaiko(db, "640001106", "アサヒノン注10mL", "5", "管", Harness.Era(Today.AddDays(-30)), "120", "")
         Harness.Sql(db, "INSERT INTO sinki VALUES ('620001101','ｻｸﾗﾐﾝ錠5mg','0','錠',?,'10.10','','','1')", Harness.Era(Today))
+        ' アサヒノン has no z_day; ソラゾール was also dispensed 0.333 x 7 = 2.331 three days ago.
+        Harness.Sql(db, "UPDATE zaiko SET z_day = '' WHERE knpplus = '640001106'")
+        Harness.Sql(Path.Combine(home, "RPPCAL", "recept.mdb"), "INSERT INTO RPPSTMPHY VALUES ('IN0002','620001303001','ソラゾール細粒10%','0.333','g')")
         Harness.RunChild("StockEntryTests.StockMode", home)
         Dim day As String = Harness.Era(Date.Today)
         Assert.Contains("620001101,ｻｸﾗﾐﾝ錠5mg,-3," & day & ",錠", Rows(db, "SELECT * FROM go_out"))
         Assert.Contains("620001101,ｻｸﾗﾐﾝ錠5mg,-3," & day & ",錠", Rows(db, "SELECT knpplus, yakname, amount, in_day, yakunit FROM all_go_out"))
         Assert.Equal("0", Harness.Scalar(db, "SELECT count(*) FROM sinki"))
+        Assert.Equal("640001106,ｱｻﾋﾉﾝ注10mL,5," & day & ",管", Rows(db, "SELECT * FROM go_out WHERE knpplus <> '620001101'"))
     End Sub
 
     Public Shared Sub StockMode()
@@ -103,6 +113,11 @@ Public Class StockEntryTests
                   Search(f, "", "Button1")
                   Assert.Equal("アサヒノン注10mL,ｻｸﾗﾐﾝ錠5mg,ｿﾗｿﾞｰﾙ細粒10%", Names(grid))
                   Dim stock As TextBox = Harness.Ctl(Of TextBox)(f, "TextBox2")
+                  ' ソラゾール: 30 - (10.5 + 2.33, each row rounded) = 17.17, by Enter as well.
+                  DoubleClick(grid, 2)
+                  Assert.Equal("17.17", stock.Text)
+                  Enter(grid, 2)
+                  Assert.Equal("17.17", stock.Text)
                   DoubleClick(grid, 1)
                   Assert.Equal("52", stock.Text)
                   stock.Text = ""
@@ -112,16 +127,36 @@ Public Class StockEntryTests
                   Enter(grid, 1)
                   Assert.Equal("52", stock.Text)
 
+                  ' A lone "-" on Enter gives no total; 保存 reports it.
+                  Enter(Harness.Ctl(Of TextBox)(f, "TextBox3"), "-")
+                  Assert.Equal("", Harness.Ctl(Of TextBox)(f, "TextBox4").Text)
                   Harness.Answer("OK")
                   Harness.Ctl(Of TextBox)(f, "TextBox3").Text = "abc"
                   Harness.Click(f, "Button2")
                   Assert.Equal("数値以外は入力できません。", Harness.Messages.Last())
 
+                  ' Another row clicked after the load: 保存 still books サクラミン.
+                  grid.CurrentCell = grid(0, 2)
                   Harness.Answer("Yes", "OK")
                   Harness.Ctl(Of TextBox)(f, "TextBox3").Text = "-3"
                   Harness.Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = Today
                   Harness.Click(f, "Button2")
                   Assert.Equal("在庫更新しました", Harness.Messages.Last())
+
+                  ' No z_day, so no current stock: the receipt alone is booked.
+                  Search(f, "アサヒ", "Button1")
+                  DoubleClick(grid, 0)
+                  Assert.Equal("", stock.Text)
+                  Harness.Answer("Yes", "OK")
+                  Harness.Ctl(Of TextBox)(f, "TextBox3").Text = "5"
+                  Harness.Click(f, "Button2")
+                  Assert.Equal("在庫更新しました", Harness.Messages.Last())
+
+                  ' A mode switch clears the loaded drug, so nothing can be entered for it.
+                  Search(f, "アサヒ", "Button1")
+                  DoubleClick(grid, 0)
+                  Harness.Ctl(Of CheckBox)(f, "CheckBox1").Checked = True
+                  Assert.False(Harness.Ctl(Of TextBox)(f, "TextBox3").Enabled)
                   Harness.Click(f, "Button4")
                   Assert.True(Menu().Enabled)
               End Sub)
@@ -211,6 +246,8 @@ Public Class StockEntryTests
                   receipt = Harness.WaitForm("Form7")
                   Assert.Equal("ソラゾール細粒10%", Harness.Ctl(Of Label)(receipt, "Label1").Text)
                   Assert.Equal("-10.5", Harness.Ctl(Of TextBox)(receipt, "TextBox2").Text)
+                  Enter(Harness.Ctl(Of TextBox)(receipt, "TextBox3"), "-")
+                  Assert.Equal("", Harness.Ctl(Of TextBox)(receipt, "TextBox4").Text)
                   Harness.Ctl(Of TextBox)(receipt, "TextBox3").Text = "100"
                   Harness.Answer("Yes")
                   Harness.Click(receipt, "Button2")
