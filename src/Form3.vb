@@ -444,7 +444,7 @@ Public Class Form3
 
                         Form6.sinki_dell(knp)
 
-                        MsgBox("在庫更新しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "在庫入力")
+                        MsgBox("在庫更新しました", MsgBoxStyle.OkOnly, "在庫入力")
 
                         DataGridView1.Columns.Clear()
 
@@ -504,16 +504,18 @@ Public Class Form3
                     ' fails, the zaiko row stays, and the drug is then reported as already
                     ' registered.
                     Connection29.Open()
-                    Command29.ExecuteNonQuery()
+                    Try
+                        Command29.ExecuteNonQuery()
 
-                    'tanaテーブル
-                    Command29.Parameters.Clear()
-                    Command29.CommandText = "INSERT INTO tana VALUES (?,?,"""","""","""")"
-                    Command29.Parameters.AddWithValue("?", DataGridView3.SelectedCells(0).Value.ToString())
-                    Command29.Parameters.AddWithValue("?", StrConv(DataGridView3.SelectedCells(1).Value, VbStrConv.Narrow))
-                    Command29.ExecuteNonQuery()
-
-                    Connection29.Close()
+                        'tanaテーブル
+                        Command29.Parameters.Clear()
+                        Command29.CommandText = "INSERT INTO tana VALUES (?,?,"""","""","""")"
+                        Command29.Parameters.AddWithValue("?", DataGridView3.SelectedCells(0).Value.ToString())
+                        Command29.Parameters.AddWithValue("?", StrConv(DataGridView3.SelectedCells(1).Value, VbStrConv.Narrow))
+                        Command29.ExecuteNonQuery()
+                    Finally
+                        Connection29.Close()
+                    End Try
 
 
                     Dim daystr As String = ""
@@ -553,7 +555,7 @@ Public Class Form3
                     Command31.ExecuteNonQuery()
                     Connection31.Close()
 
-                    MsgBox("新規薬品在庫登録しました", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "在庫入力")
+                    MsgBox("新規薬品在庫登録しました", MsgBoxStyle.OkOnly, "在庫入力")
 
                     DataGridView3.Columns.Clear()
 

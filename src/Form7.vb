@@ -81,6 +81,9 @@ Public Class Form7
                 oleCmd2.ExecuteNonQuery()
                 oleCon2.Close()
 
+                oleCmd2.Dispose()
+                oleCon2.Dispose()
+
                 ' The grid shows the new total before the row is removed from sinki.
                 Form29.DataGridView3.SelectedCells.Item(2).Value = TextBox4.Text
 
@@ -93,6 +96,9 @@ Public Class Form7
                 oleConb.Open()
                 oleCmdb.ExecuteNonQuery()
                 oleConb.Close()
+
+                oleCmdb.Dispose()
+                oleConb.Dispose()
                 Me.Close()
             Else
                 Exit Sub
