@@ -468,6 +468,12 @@ Public Class Form3
 
             ElseIf CheckBox1.Checked = True Then
 
+                ' The values below are read from the selected row, so the loaded drug's row (code
+                ' knp) is selected again in case another row was clicked since.
+                For Each r As DataGridViewRow In DataGridView3.Rows
+                    If r.Cells(0).Value = knp Then DataGridView3.CurrentCell = r.Cells(0)
+                Next
+
                 ' A new drug has no prior stock, so the total equals the entered quantity.
                 TextBox4.Text = TextBox3.Text
                 Dim ret As MsgBoxResult = MsgBox("新規在庫更新しますか？", MsgBoxStyle.YesNo, "在庫入力")

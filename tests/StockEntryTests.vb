@@ -197,6 +197,8 @@ Public Class StockEntryTests
                   Search(f, "ジョウ", "Button1")
                   Enter(grid, 1)
                   Harness.Ctl(Of TextBox)(f, "TextBox3").Text = "20"
+                  ' サクラミン clicked after the load: still ミドリノール.
+                  grid.CurrentCell = grid(0, 0)
                   Harness.Answer("Yes", "OK")
                   Harness.Click(f, "Button2")
                   Assert.Equal("新規薬品在庫登録しました", Harness.Messages.Last())
