@@ -23,7 +23,8 @@ Public Class Form7
     End Sub
     Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
         If e.KeyCode = Keys.Enter Then
-            If Not TextBox3.Text = "" Then
+            ' Text that is no number, such as a lone "-", is left for 確定 to report.
+            If Decimal.TryParse(TextBox3.Text, Nothing) Then
                 Dim desu_now As Decimal = TextBox2.Text
                 Dim desu_zaiko As Decimal = TextBox3.Text
                 TextBox4.Text = desu_now + desu_zaiko
@@ -80,6 +81,9 @@ Public Class Form7
                 oleCmd2.ExecuteNonQuery()
                 oleCon2.Close()
 
+                oleCmd2.Dispose()
+                oleCon2.Dispose()
+
                 ' The grid shows the new total before the row is removed from sinki.
                 Form29.DataGridView3.SelectedCells.Item(2).Value = TextBox4.Text
 
@@ -92,6 +96,9 @@ Public Class Form7
                 oleConb.Open()
                 oleCmdb.ExecuteNonQuery()
                 oleConb.Close()
+
+                oleCmdb.Dispose()
+                oleConb.Dispose()
                 Me.Close()
             Else
                 Exit Sub
