@@ -975,7 +975,7 @@ Partial Public Class Form15
         End If
     End Sub
     Private Sub TextBox2_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
-        If TextBox2.Text <> "" Then
+        If e.KeyCode = Keys.Enter And TextBox2.Text <> "" Then
             Button2.Focus()
         End If
     End Sub

@@ -46,6 +46,16 @@ Public Class BarcodeTests
         Return Harness.Ctl(Of Control)(f, name).Text
     End Function
 
+    ''' <summary>Keys as the keyboard sends them to the control with the focus. SendKeys sends to the active window, which Xvfb without a window manager never has.</summary>
+    Private Shared Sub Type(ByVal c As Control, ByVal keys As String)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        GetType(SendKeys).GetMethod("Parse", flags).Invoke(Nothing, {keys})
+        Dim queue As Collections.Queue = DirectCast(GetType(SendKeys).GetField("keys", flags).GetValue(Nothing), Collections.Queue)
+        GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("SendInput", flags).Invoke(Nothing, {c.Handle, queue})
+        queue.Clear()
+        Application.DoEvents()
+    End Sub
+
     <Fact>
     Public Sub ScanFromYakhotAndMedisThenSave()
         Dim home As String = Prepare(True)
@@ -217,6 +227,17 @@ Public Class BarcodeTests
                           Harness.Click(r, "Button2")
                           Harness.Click(f, "Button2")
                           Assert.Equal(2, Grid(f).RowCount)
+                          ' A count other than the default, typed key by key, stays in the count box; Enter goes on to 決定.
+                          Scan(f, Sakuramin)
+                          Dim count As TextBox = Harness.Ctl(Of TextBox)(f, "TextBox2")
+                          count.Focus()
+                          count.SelectAll()
+                          Type(count, "12")
+                          Assert.True(count.Focused)
+                          Type(count, "{ENTER}")
+                          Assert.True(Harness.Ctl(Of Button)(f, "Button2").Focused)
+                          Harness.Click(f, "Button2")
+                          Assert.Equal("12", Grid(f).Item(7, 2).Value)
                           Harness.Answer("No")
                           Harness.Click(f, "Button6")
                           Assert.True(f.Visible AndAlso Not Harness.FindForm("Form6").Enabled)
