@@ -140,7 +140,8 @@ Public Class Form22
 
     Private Sub DataGridView3_DoubleClick(sender As Object, e As EventArgs) Handles DataGridView3.DoubleClick
         ' Writes into Form21's current selection by index, so that row must expose at least eight
-        ' selected cells. Cell 2 is left as it was.
+        ' selected cells. Cell 2 is left as it was. With no row chosen nothing is copied, as with 決定.
+        If DataGridView3.SelectedCells.Count = 0 Then Exit Sub
         Form21.DataGridView1.SelectedCells(0).Value = DataGridView3.SelectedCells(0).Value
         Form21.DataGridView1.SelectedCells(1).Value = StrConv(DataGridView3.SelectedCells(1).Value, VbStrConv.Narrow)
         Form21.DataGridView1.SelectedCells(3).Value = DataGridView3.SelectedCells(2).Value

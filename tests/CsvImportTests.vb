@@ -67,7 +67,11 @@ Public Class CsvImportTests
                           Dim s As Form = Harness.WaitForm("Form22")
                           Harness.Ctl(Of TextBox)(s, "TextBox1").Text = "ｺﾊﾙﾝ"
                           Harness.Click(s, "Button1")
-                          DoubleClick(Harness.Ctl(Of DataGridView)(s, "DataGridView3"))
+                          ' A double-click on the grid found before a row is chosen (on its header) does nothing.
+                          Dim found As DataGridView = Harness.Ctl(Of DataGridView)(s, "DataGridView3")
+                          found.GetType().GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(found, {EventArgs.Empty})
+                          Assert.True(s.Visible)
+                          DoubleClick(found)
                           Harness.WaitFor(Function() f.Enabled, "Form21 enabled")
                           Assert.Equal("620001606", g.Item(0, 2).Value)
                           Assert.Equal("30", g.Item(2, 2).Value)
