@@ -321,8 +321,8 @@ ab:
                 Dim kousin_deta As Integer = 0
                 ' Whole months between the stored update date, converted back to western form, and
                 ' today. For example, R05/04/01 with today 2023/06/15 gives 2. The rollover needs
-                ' more than 1 and tana_day = "0".
-                kousin_deta = Val(DateDiff("m", hizuke(kousin_text), Now))
+                ' more than 1 and tana_day = "0". With no stored date it stays 0.
+                If kousin_text <> "" Then kousin_deta = Val(DateDiff("m", hizuke(kousin_text), Now))
 
                 If tana_day = "0" AndAlso kousin_deta > 1 Then
                     Me.Cursor = Cursors.WaitCursor

@@ -15,6 +15,14 @@ Public Class StartTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub MenuComesUpWithoutAStoredUpdateDate()
+        Dim home As String = Harness.NewHome()
+        Harness.Sql(Harness.Db(home), "UPDATE kousin SET shoki = '1', kousin_day = NULL WHERE number = '1'")
+        Harness.RunChild("StartTests.MenuUp", home)
+        Assert.Null(Harness.Scalar(Harness.Db(home), "SELECT kousin_day FROM kousin"))
+    End Sub
+
     Public Shared Sub MenuUp()
         Harness.Start(Sub()
                           Dim menu As Form = Harness.FindForm("Form6")
