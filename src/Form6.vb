@@ -941,8 +941,9 @@ documentPath)
             End If
 
             ' Probes backwards one day at a time, starting from tomorrow. For example, on
-            ' 2023/06/15 it tries 20230616, then 20230615, 20230614 and so on. There is no lower
-            ' bound, so the loop ends only when some day's file answers.
+            ' 2023/06/15 it tries 20230616, then 20230615, 20230614 and so on. It ends when some
+            ' day's file answers, at the date of the local data (nothing newer), or when the server
+            ' cannot be reached or fails other than with 404.
             Do
 
                 Dim kyou As Date = Now
@@ -953,7 +954,12 @@ documentPath)
 
                 Dim kakunin_url = "http://www2.medis.or.jp/hcode/moto_data/h" & down_file & ".lzh"
 
-                If kousin_day_get(kakunin_url) <> "none" Then
+                Dim kakunin As String = kousin_day_get(kakunin_url)
+                If kakunin = "error" Then
+                    MsgBox("インターネットに接続されていません", MsgBoxStyle.OkOnly, "接続確認")
+                    Exit Sub
+                End If
+                If kakunin <> "none" OrElse down_file <= genzai_jan_day Then
                     new_jan_day = down_file
                     new_jan_hyouji_day = Strings.Left(down_file, 4) & "年" & Mid(down_file, 5, 2) & "月" & Mid(down_file, 7, 2) & "日"
                     Exit Do
@@ -969,8 +975,8 @@ documentPath)
     End Sub
 
     ''' <summary>
-    ''' Returns the Last-Modified time of the URL. Any exception, including a non-success HTTP
-    ''' status, gives "none", which is the only value the caller checks.
+    ''' Returns the Last-Modified time of the URL. A 404 (no file for that day) gives "none"; any
+    ''' other exception, an unreachable server or another HTTP status, gives "error".
     ''' </summary>
     Private Function kousin_day_get(ByVal s As String) As String
 
@@ -990,8 +996,11 @@ documentPath)
             '閉じる
             httpRes.Close()
 
-        Catch ex As Exception
+        Catch ex As System.Net.WebException When TypeOf ex.Response Is System.Net.HttpWebResponse AndAlso CType(ex.Response, System.Net.HttpWebResponse).StatusCode = System.Net.HttpStatusCode.NotFound
             kousin_day_get = "none"
+            Exit Function
+        Catch ex As Exception
+            kousin_day_get = "error"
             Exit Function
         End Try
 

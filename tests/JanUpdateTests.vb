@@ -27,6 +27,28 @@ Public Class JanUpdateTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub UnreachableServerEndsWithANotice()
+        Dim home As String = Harness.NewHome()
+        Harness.Sql(Harness.Db(home), "UPDATE kousin SET shoki = '1', kousin_day = ? WHERE number = '1'", Harness.Era(Today))
+        ' http_proxy at a port where nothing listens: every request is refused.
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & DirectCast(probe.LocalEndpoint, IPEndPoint).Port & "/")
+        probe.Stop()
+        Harness.RunChild("JanUpdateTests.Unreachable", home)
+    End Sub
+
+    Public Shared Sub Unreachable()
+        Harness.Start(Sub()
+                          Dim menu As Form = Harness.FindForm("Form6")
+                          Harness.Answer("Yes", "OK")
+                          Harness.Click(menu, "Button14")
+                          Assert.Equal("インターネットに接続されていません", Harness.Messages(1))
+                          Assert.True(menu.Enabled AndAlso Harness.FindForm("Form41") Is Nothing)
+                      End Sub)
+    End Sub
+
     Public Shared Sub Update()
         Harness.Start(Sub()
                           Dim menu As Form = Harness.FindForm("Form6")
