@@ -913,7 +913,7 @@ documentPath)
         If MsgBox("ＪＡＮデータ更新しますか？" & ControlChars.CrLf & "(インターネット接続が必要になります)", MsgBoxStyle.YesNo, "ＪＡＮデータ更新") = MsgBoxResult.Yes Then
 
             If Not System.Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable Then
-                MsgBox("インターネットに接続されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "接続確認")
+                MsgBox("インターネットに接続されていません", MsgBoxStyle.OkOnly, "接続確認")
                 Exit Sub
             End If
 
