@@ -420,7 +420,7 @@ kousin_end:
                                       System.IO.SearchOption.AllDirectories)
 
         'ファイル名を逆順にソート
-        System.Array.Sort(files)
+        System.Array.Sort(files.Select(Function(n) System.IO.Path.GetFileName(n)).ToArray(), files)
         System.Array.Reverse(files)
 
         If files.Length > 0 Then
@@ -924,7 +924,7 @@ documentPath)
                                       System.IO.SearchOption.AllDirectories)
 
             'ファイル名を逆順にソート
-            System.Array.Sort(files)
+            System.Array.Sort(files.Select(Function(n) System.IO.Path.GetFileName(n)).ToArray(), files)
             System.Array.Reverse(files)
             Dim i As Integer = 1
 
