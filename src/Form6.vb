@@ -218,14 +218,15 @@ documentPath)
 
         ' SELECT INTO fails once all_go_out already exists. The jump to ab then skips the ALTER,
         ' so the a1 to a5 columns are added only on the run that creates the table.
+        Dim connection_a As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & stock_mdb)
         Try
-            Dim connection_a As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & stock_mdb)
             Dim command_a As OleDbCommand = connection_a.CreateCommand
             command_a.CommandText = "select * into all_go_out from go_out"
             connection_a.Open()
             command_a.ExecuteNonQuery()
             connection_a.Close()
         Catch ex As Exception
+            connection_a.Close()
             GoTo ab
         End Try
 
