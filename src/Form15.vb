@@ -1058,7 +1058,7 @@ Partial Public Class Form15
     End Function
 
     ''' <summary>
-    ''' Picks the MEDIS file with the highest path in sort order. With no match, dir_yakhot stays
+    ''' Picks the MEDIS file whose name sorts last. With no match, dir_yakhot stays
     ''' Nothing.
     ''' </summary>
     Private Sub yakhot_file()
@@ -1084,9 +1084,9 @@ Partial Public Class Form15
 
         Next
 
-        ' Sorting uses the whole path, so subfolder names take part in the order.
+        ' Sorted by file name, so a file in a subfolder takes its place by its own name.
         If sdir IsNot Nothing Then
-            Array.Sort(Of String)(sdir)  'sort
+            Array.Sort(sdir.Select(Function(n) IO.Path.GetFileName(n)).ToArray(), sdir)  'sort
 
             dir_yakhot = sdir(sdir.Length - 1) 'sdir()内の最後に格納されているpath取出し
         End If
