@@ -218,14 +218,15 @@ documentPath)
 
         ' SELECT INTO fails once all_go_out already exists. The jump to ab then skips the ALTER,
         ' so the a1 to a5 columns are added only on the run that creates the table.
+        Dim connection_a As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & stock_mdb)
         Try
-            Dim connection_a As OleDbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & stock_mdb)
             Dim command_a As OleDbCommand = connection_a.CreateCommand
             command_a.CommandText = "select * into all_go_out from go_out"
             connection_a.Open()
             command_a.ExecuteNonQuery()
             connection_a.Close()
         Catch ex As Exception
+            connection_a.Close()
             GoTo ab
         End Try
 
@@ -321,8 +322,8 @@ ab:
                 Dim kousin_deta As Integer = 0
                 ' Whole months between the stored update date, converted back to western form, and
                 ' today. For example, R05/04/01 with today 2023/06/15 gives 2. The rollover needs
-                ' more than 1 and tana_day = "0".
-                kousin_deta = Val(DateDiff("m", hizuke(kousin_text), Now))
+                ' more than 1 and tana_day = "0". With no stored date it stays 0.
+                If kousin_text <> "" Then kousin_deta = Val(DateDiff("m", hizuke(kousin_text), Now))
 
                 If tana_day = "0" AndAlso kousin_deta > 1 Then
                     Me.Cursor = Cursors.WaitCursor
@@ -420,7 +421,7 @@ kousin_end:
                                       System.IO.SearchOption.AllDirectories)
 
         'ファイル名を逆順にソート
-        System.Array.Sort(files)
+        System.Array.Sort(files.Select(Function(n) System.IO.Path.GetFileName(n)).ToArray(), files)
         System.Array.Reverse(files)
 
         If files.Length > 0 Then
@@ -913,7 +914,7 @@ documentPath)
         If MsgBox("ＪＡＮデータ更新しますか？" & ControlChars.CrLf & "(インターネット接続が必要になります)", MsgBoxStyle.YesNo, "ＪＡＮデータ更新") = MsgBoxResult.Yes Then
 
             If Not System.Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable Then
-                MsgBox("インターネットに接続されていません", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "接続確認")
+                MsgBox("インターネットに接続されていません", MsgBoxStyle.OkOnly, "接続確認")
                 Exit Sub
             End If
 
@@ -924,7 +925,7 @@ documentPath)
                                       System.IO.SearchOption.AllDirectories)
 
             'ファイル名を逆順にソート
-            System.Array.Sort(files)
+            System.Array.Sort(files.Select(Function(n) System.IO.Path.GetFileName(n)).ToArray(), files)
             System.Array.Reverse(files)
             Dim i As Integer = 1
 
@@ -941,8 +942,9 @@ documentPath)
             End If
 
             ' Probes backwards one day at a time, starting from tomorrow. For example, on
-            ' 2023/06/15 it tries 20230616, then 20230615, 20230614 and so on. There is no lower
-            ' bound, so the loop ends only when some day's file answers.
+            ' 2023/06/15 it tries 20230616, then 20230615, 20230614 and so on. It ends when some
+            ' day's file answers, at the date of the local data (nothing newer), or when the server
+            ' cannot be reached or fails other than with 404.
             Do
 
                 Dim kyou As Date = Now
@@ -953,7 +955,12 @@ documentPath)
 
                 Dim kakunin_url = "http://www2.medis.or.jp/hcode/moto_data/h" & down_file & ".lzh"
 
-                If kousin_day_get(kakunin_url) <> "none" Then
+                Dim kakunin As String = kousin_day_get(kakunin_url)
+                If kakunin = "error" Then
+                    MsgBox("インターネットに接続されていません", MsgBoxStyle.OkOnly, "接続確認")
+                    Exit Sub
+                End If
+                If kakunin <> "none" OrElse down_file <= genzai_jan_day Then
                     new_jan_day = down_file
                     new_jan_hyouji_day = Strings.Left(down_file, 4) & "年" & Mid(down_file, 5, 2) & "月" & Mid(down_file, 7, 2) & "日"
                     Exit Do
@@ -969,8 +976,8 @@ documentPath)
     End Sub
 
     ''' <summary>
-    ''' Returns the Last-Modified time of the URL. Any exception, including a non-success HTTP
-    ''' status, gives "none", which is the only value the caller checks.
+    ''' Returns the Last-Modified time of the URL. A 404 (no file for that day) gives "none"; any
+    ''' other exception, an unreachable server or another HTTP status, gives "error".
     ''' </summary>
     Private Function kousin_day_get(ByVal s As String) As String
 
@@ -990,8 +997,11 @@ documentPath)
             '閉じる
             httpRes.Close()
 
-        Catch ex As Exception
+        Catch ex As System.Net.WebException When TypeOf ex.Response Is System.Net.HttpWebResponse AndAlso CType(ex.Response, System.Net.HttpWebResponse).StatusCode = System.Net.HttpStatusCode.NotFound
             kousin_day_get = "none"
+            Exit Function
+        Catch ex As Exception
+            kousin_day_get = "error"
             Exit Function
         End Try
 
