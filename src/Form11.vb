@@ -337,7 +337,7 @@ Public Class Form11
     Private Sub color_ck()
         '有効期限チェック
         For q As Integer = 0 To DataGridView1.RowCount - 1
-            If DataGridView1.Item(7, q).Value <> "" Then
+            If Convert.ToString(DataGridView1.Item(7, q).Value) <> "" Then
                 ' Column 7 is compared as text against the era form of today, so it must use the
                 ' same "R06/05/01" layout. Earlier dates turn pink; today or later turns yellow.
                 If (DataGridView1.Item(7, q).Value) < hizuke_h(Now) Then

@@ -380,7 +380,7 @@ Public Class Form18
     ''' </summary>
     Private Sub color_ck()
         For iii As Integer = 0 To DataGridView1.RowCount - 1
-            If DataGridView1.Item(7, iii).Value <> "" Then
+            If Convert.ToString(DataGridView1.Item(7, iii).Value) <> "" Then
                 If DataGridView1.Item(7, iii).Value < hizuke_h(Now) Then
                     DataGridView1.Rows(iii).DefaultCellStyle.BackColor = Color.LightPink
                 ElseIf DataGridView1.Item(7, iii).Value >= hizuke_h(Now) Then

@@ -392,7 +392,7 @@ Public Class Form40
         Dim n As Integer = 0
         Dim n1 As Integer = DataGridView1.RowCount
         While n < n1
-            If DataGridView1(7, n).Value <> "" Then
+            If Convert.ToString(DataGridView1(7, n).Value) <> "" Then
                 ' Column 7 is compared as text with today's date in era form, e.g. "R06/05/10".
                 ' Earlier dates are shaded pink, today or later yellow.
                 If DataGridView1(7, n).Value < hizuke_h(Now) Then

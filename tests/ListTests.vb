@@ -32,6 +32,8 @@ Public Class ListTests
             Harness.Sql(db, "INSERT INTO zaiko VALUES (?,?,?,?,?,?,?,?,?,'','','','')", r(0), r(1), r(2), r(3), D(60), r(4), r(5), r(6), r(7))
             Harness.Sql(db, "INSERT INTO tana VALUES (?,?,'','','')", r(0), r(1))
         Next
+        ' A drug with no 経過措置 date at all (NULL), listed before the dated ones.
+        Harness.Sql(db, "UPDATE zaiko SET [limit] = NULL WHERE knpplus = '620001606'")
         Harness.Sql(db, "INSERT INTO go_out VALUES ('620001101','ｻｸﾗﾐﾝ錠5mg','100',?,'錠'), ('620001101','ｻｸﾗﾐﾝ錠5mg','50',?,'錠'), ('620001303','ｿﾗｿﾞｰﾙ細粒10%','-10',?,'g'), ('B00000001','ｶﾞｰｾﾞ10枚入','12',?,'袋')", D(20), D(5), D(15), D(61))
         Harness.Sql(db, "INSERT INTO yakhot VALUES ('4900000000011','B00000001','ｶﾞｰｾﾞ10枚入','10','袋','200','300','')")
         Directory.CreateDirectory(Path.Combine(home, "csv"))
