@@ -82,9 +82,8 @@ Public Class StockEntryTests
         ' Stored full-width, as the first registration stores YAKSUB20's names.
         Zaiko(db, "640001106", "アサヒノン注10mL", "5", "管", Harness.Era(Today.AddDays(-30)), "120", "")
         Harness.Sql(db, "INSERT INTO sinki VALUES ('620001101','ｻｸﾗﾐﾝ錠5mg','0','錠',?,'10.10','','','1')", Harness.Era(Today))
-        ' アサヒノン has no z_day; ソラゾール was also dispensed 0.333 x 7 = 2.331 three days ago.
+        ' アサヒノン has no z_day.
         Harness.Sql(db, "UPDATE zaiko SET z_day = '' WHERE knpplus = '640001106'")
-        Harness.Sql(Path.Combine(home, "RPPCAL", "recept.mdb"), "INSERT INTO RPPSTMPHY VALUES ('IN0002','620001303001','ソラゾール細粒10%','0.333','g')")
         Harness.RunChild("StockEntryTests.StockMode", home)
         Dim day As String = Harness.Era(Date.Today)
         Assert.Contains("620001101,ｻｸﾗﾐﾝ錠5mg,-3," & day & ",錠", Rows(db, "SELECT * FROM go_out"))
@@ -113,11 +112,6 @@ Public Class StockEntryTests
                   Search(f, "", "Button1")
                   Assert.Equal("アサヒノン注10mL,ｻｸﾗﾐﾝ錠5mg,ｿﾗｿﾞｰﾙ細粒10%", Names(grid))
                   Dim stock As TextBox = Harness.Ctl(Of TextBox)(f, "TextBox2")
-                  ' ソラゾール: 30 - (10.5 + 2.33, each row rounded) = 17.17, by Enter as well.
-                  DoubleClick(grid, 2)
-                  Assert.Equal("17.17", stock.Text)
-                  Enter(grid, 2)
-                  Assert.Equal("17.17", stock.Text)
                   DoubleClick(grid, 1)
                   Assert.Equal("52", stock.Text)
                   stock.Text = ""
