@@ -46,28 +46,28 @@ Public Class Form37
         'DAtagridviewの列数を決定　1列目タイプは文字列を指定　個数分繰り返す
         'DataGridView3は＊文字列だけ
 
-        DataGridView3.Columns.Add(CStr(1), "knpplus")
+        DataGridView3.Columns.Add("1", "knpplus")
         ' Every column is added with the name "1", and all code addresses columns by index. The
         ' order is 0 code, 1 name, 2 count, 3 unit, 4 z_day, 5 price, 6 s_cost, 7 dosage form, 8
         ' transitional deadline, 9 confirmation date.
         DataGridView3.Columns(0).HeaderText = "基金コード"
-        DataGridView3.Columns.Add(CStr(1), "yakname")
+        DataGridView3.Columns.Add("1", "yakname")
         DataGridView3.Columns(1).HeaderText = "yakname"
-        DataGridView3.Columns.Add(CStr(1), "amount")
+        DataGridView3.Columns.Add("1", "amount")
         DataGridView3.Columns(2).HeaderText = "amount"
-        DataGridView3.Columns.Add(CStr(1), "yakunit")
+        DataGridView3.Columns.Add("1", "yakunit")
         DataGridView3.Columns(3).HeaderText = "yakunit"
-        DataGridView3.Columns.Add(CStr(1), "z_day")
+        DataGridView3.Columns.Add("1", "z_day")
         DataGridView3.Columns(4).HeaderText = "z_day"
-        DataGridView3.Columns.Add(CStr(1), "yakcost")
+        DataGridView3.Columns.Add("1", "yakcost")
         DataGridView3.Columns(5).HeaderText = "yakcost"
-        DataGridView3.Columns.Add(CStr(1), "s_cost")
+        DataGridView3.Columns.Add("1", "s_cost")
         DataGridView3.Columns(6).HeaderText = "s_cost"
-        DataGridView3.Columns.Add(CStr(1), "zaikei")
+        DataGridView3.Columns.Add("1", "zaikei")
         DataGridView3.Columns(7).HeaderText = "zaikei"
-        DataGridView3.Columns.Add(CStr(1), "limit")
+        DataGridView3.Columns.Add("1", "limit")
         DataGridView3.Columns(8).HeaderText = "limit"
-        DataGridView3.Columns.Add(CStr(1), "kakutei")
+        DataGridView3.Columns.Add("1", "kakutei")
         DataGridView3.Columns(9).HeaderText = "kakutei"
 
         'progress bar　100
@@ -180,25 +180,25 @@ Public Class Form37
         'datagrid4
         'DAtagridviewの列数を決定　1列目タイプは文字列を指定　個数分繰り返す
 
-        DataGridView4.Columns.Add(CStr(1), "knpplus")
+        DataGridView4.Columns.Add("1", "knpplus")
         ' Layout is 0 code, 1 name, 2 count, 3 unit, 4 price, 5 deadline, 6 dosage form, 7
         ' confirmation date, 8 incoming count. csv_ck copies by these positions.
         DataGridView4.Columns(0).HeaderText = "knpplus"
-        DataGridView4.Columns.Add(CStr(1), "yakname")
+        DataGridView4.Columns.Add("1", "yakname")
         DataGridView4.Columns(1).HeaderText = "yakname"
-        DataGridView4.Columns.Add(CStr(1), "amount")
+        DataGridView4.Columns.Add("1", "amount")
         DataGridView4.Columns(2).HeaderText = "amount"
-        DataGridView4.Columns.Add(CStr(1), "yakunit")
+        DataGridView4.Columns.Add("1", "yakunit")
         DataGridView4.Columns(3).HeaderText = "yakunit"
-        DataGridView4.Columns.Add(CStr(1), "yakcost")
+        DataGridView4.Columns.Add("1", "yakcost")
         DataGridView4.Columns(4).HeaderText = "yakcost"
-        DataGridView4.Columns.Add(CStr(1), "limit")
+        DataGridView4.Columns.Add("1", "limit")
         DataGridView4.Columns(5).HeaderText = "limit"
-        DataGridView4.Columns.Add(CStr(1), "zaikei")
+        DataGridView4.Columns.Add("1", "zaikei")
         DataGridView4.Columns(6).HeaderText = "zaikei"
-        DataGridView4.Columns.Add(CStr(1), "kakutei")
+        DataGridView4.Columns.Add("1", "kakutei")
         DataGridView4.Columns(7).HeaderText = "kakutei"
-        DataGridView4.Columns.Add(CStr(1), "nyuko")
+        DataGridView4.Columns.Add("1", "nyuko")
         DataGridView4.Columns(8).HeaderText = "nyuko"
 
 

@@ -53,10 +53,8 @@ Public Class Form5
     End Function
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim a As String
         ' CStr formats with the current culture, which must produce yyyy/MM/dd for hizuke_h.
-        a = CStr(DateTimePicker1.Value)
-        zaiko_day = (hizuke_h(CStr(a)))
+        zaiko_day = hizuke_h(CStr(DateTimePicker1.Value))
         Form11.Show()
     End Sub
 End Class

@@ -992,7 +992,7 @@ documentPath)
             CType(httpReq.GetResponse(), System.Net.HttpWebResponse)
 
             'ページの最終更新日時 
-            kousin_day_get = Format(httpRes.LastModified, "yyyy/MM/dd HH:mm:ss").ToString
+            kousin_day_get = Format(httpRes.LastModified, "yyyy/MM/dd HH:mm:ss")
 
             '閉じる
             httpRes.Close()
