@@ -248,12 +248,11 @@ Public Class Form22
     ''' </summary>
     Private Sub color_ck()
         For kk As Integer = 0 To DataGridView3.RowCount - 1
-            Dim rrr As Integer = kk
-            If DataGridView3.Item(4, rrr).Value <> "" Then
-                If DataGridView3.Item(4, rrr).Value < hizuke_h(Now) Then
-                    DataGridView3.Rows(rrr).DefaultCellStyle.BackColor = Color.LightPink
-                ElseIf DataGridView3.Item(4, rrr).Value >= hizuke_h(Now) Then
-                    DataGridView3.Rows(rrr).DefaultCellStyle.BackColor = Color.Yellow
+            If DataGridView3.Item(4, kk).Value <> "" Then
+                If DataGridView3.Item(4, kk).Value < hizuke_h(Now) Then
+                    DataGridView3.Rows(kk).DefaultCellStyle.BackColor = Color.LightPink
+                ElseIf DataGridView3.Item(4, kk).Value >= hizuke_h(Now) Then
+                    DataGridView3.Rows(kk).DefaultCellStyle.BackColor = Color.Yellow
                 End If
             End If
         Next

@@ -278,7 +278,6 @@ Public Class Form28
         DataGridView4.Columns(6).Visible = False
         DataGridView4.Columns(8).Visible = False
 
-        Dim timei As DateTime = Now
         ' Confirmation dates cannot be set in the future.
         Me.DateTimePicker1.MaxDate = Now
         Me.DateTimePicker2.MaxDate = Now
@@ -1261,7 +1260,6 @@ a:
                 Dim con10 As New System.Data.OleDb.OleDbConnection _
                                    ("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & stock_mdb)
                 Dim cmd10 As System.Data.OleDb.OleDbCommand = con10.CreateCommand()
-                Dim strDate As String = hizuke_h(DateAdd("d", 1, Now))
                 cmd10.CommandText = "UPDATE kousin SET shoki = " & Chr(34) & "2" & Chr(34) _
                 + " WHERE number = " & Chr(39) & "1" & Chr(39)
                 con10.Open()

@@ -20,9 +20,6 @@ Public Class Form35
         adapter.Dispose()
         command.Dispose()
         con.Dispose()
-        Dim i As Integer
-        For i = 0 To DataGridView1.RowCount - 1
-        Next
 
         yakhot_file()
     End Sub

@@ -227,8 +227,6 @@ Public Class Form37
         DataGridView4.Columns(8).Visible = False
 
 
-        Dim dt_n As Date = Now
-
         ' Confirmation dates cannot lie in the future.
         DateTimePicker1.MaxDate = Now
         DateTimePicker2.MaxDate = Now
@@ -1299,8 +1297,6 @@ ck_2:
 
         Dim cn_k As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & stock_mdb)
         Dim cmd_k As System.Data.OleDb.OleDbCommand = cn_k.CreateCommand()
-        Dim n_now As Date
-        n_now = Now
         Dim kousin_d As String
         kousin_d = hizuke_h(DateAdd("d", 1, Now))
         cmd_k.CommandText = "UPDATE kousin SET kousin_day = ?,shoki = ""1"" WHERE number = '1'"

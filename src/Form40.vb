@@ -425,7 +425,6 @@ Public Class Form40
     ''' </summary>
     Private Function hizuke_h(ByVal s As String) As String
 
-        Dim wareki As String
         Dim convertyear As String
         If Val(Strings.Left(s, 4)) >= 2019 And Val(Mid(s, 6, 2)) >= 5 Or Val(Strings.Left(s, 4)) >= 2020 Then
             convertyear = (Val(Strings.Left(s, 4)) - 2019 + 1).ToString("00")

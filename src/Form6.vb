@@ -1675,7 +1675,6 @@ abc:
         '薬品漏れに選定後のコードが残っていない時用、既存コードを薬価に
 
         Dim s As String = "0"
-        Dim kakunin As Integer = "0"
         Dim kyu As String = sentei_oldcode(knp)
 
         If knp = kyu Then

@@ -310,7 +310,6 @@ Private Function hizuke(ByVal s As String) As String
                 Else
                     suchi = hizuke_h_h(suchi)
                 End If
-                Dim gentyou_hi_h As String = hizuke_h(Now)
                 sentei_yakka_jan = Form6.sentei_yaka(zai_no)
 
                 sentei_yakka_jan = sentei_yakka_jan.Replace("""", "")  'shift JIS keninntai
