@@ -364,7 +364,7 @@ Public Class Form18
     ''' <summary>
     ''' Cancelling keeps the form open; Form6 is enabled again only when closing goes ahead.
     ''' </summary>
-    Private Sub Form11_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub Form18_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         Dim result As MsgBoxResult
         result = MsgBox("画面を閉じますか？", MsgBoxStyle.YesNo, "在庫一覧表")
         If result = MsgBoxResult.No Then

@@ -52,13 +52,13 @@ Public Class Form3
             ' wholly to one of them.
             Dim s As String = StrConv(TextBox1.Text, VbStrConv.Narrow)
 
-            Dim stoday As String = ""
+            Dim s_hyphen As String = ""
 
-            stoday = Replace(s, "ｰ", "-")
+            s_hyphen = Replace(s, "ｰ", "-")
 
-            Dim stoday1 As String = ""
+            Dim s_chouon As String = ""
 
-            stoday1 = Replace(s, "-", "ｰ")
+            s_chouon = Replace(s, "-", "ｰ")
 
             'DataGridView1の表示
             Dim Connection1 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Form6.stock_mdb)
@@ -69,8 +69,8 @@ Public Class Form3
             ' Jet binds ? by position, so parameters must be added in SQL order. An empty search
             ' gives "%%" and lists every drug.
             Command1.CommandText = "SELECT knpplus,yakname,yakunit,yakcost,limit From zaiko WHERE yakname LIKE ? OR yakname LIKE ? ORDER BY yakname"
-            Command1.Parameters.AddWithValue("?", "%" + stoday + "%")
-            Command1.Parameters.AddWithValue("?", "%" + stoday1 + "%")
+            Command1.Parameters.AddWithValue("?", "%" + s_hyphen + "%")
+            Command1.Parameters.AddWithValue("?", "%" + s_chouon + "%")
             Adapter1.Fill(Datset1)
             DataGridView1.DataSource = Datset1
 

@@ -265,13 +265,13 @@ Public Class Form35
         command_x1 = conx1.CreateCommand()
         command_x1.CommandText = ("SELECT amount FROM zaiko WHERE knpplus = ?")
         command_x1.Parameters.AddWithValue("knpplus", knpplus)
-        Dim s_day As String
-        s_day = ""
+        Dim zaiko_amount As String
+        zaiko_amount = ""
         conx1.Open()
-        s_day = CType(command_x1.ExecuteScalar(), String)
+        zaiko_amount = CType(command_x1.ExecuteScalar(), String)
         command_x1.Dispose()
         conx1.Close()
-        amount = s_day
+        amount = zaiko_amount
     End Function
     ''' <summary>
     ''' Shows the MEDIS*.TXT path that sorts last under weltera_stock; the label stays unchanged when

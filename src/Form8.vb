@@ -173,14 +173,14 @@ Public Class Form8
         Call yaka_ck()
 
         '薬価期限切れ
-        Dim benefit As String = hizuke_h(Now)
+        Dim today_h As String = hizuke_h(Now)
         If DataGridView1.RowCount > 0 Then
             bar_count1 = 3000 / DataGridView1.RowCount
         End If
         For rp As Integer = 0 To DataGridView1.RowCount - 1
             ' DBNull gives "" from ToString, so rows without a limit are skipped; a limit earlier
             ' than today's era date zeroes yakcost and clears s_cost.
-            If DataGridView1(7, rp).Value.ToString < benefit And DataGridView1(7, rp).Value.ToString <> "" Then
+            If DataGridView1(7, rp).Value.ToString < today_h And DataGridView1(7, rp).Value.ToString <> "" Then
                 '在庫更新
                 Dim oleDbConnection_yaka_keika As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & _
 "Data Source=" & Form6.stock_mdb)
