@@ -319,8 +319,7 @@ Public Class Form40
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
-        ' 6 is the Yes result of MsgBox.
-        If MsgBox("CSV出力しますか", MsgBoxStyle.YesNo, "CSV出力") = 6 Then
+        If MsgBox("CSV出力しますか", MsgBoxStyle.YesNo, "CSV出力") = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             Application.DoEvents()
             'csvファイルの存在チェック
@@ -380,8 +379,8 @@ Public Class Form40
         Close()
     End Sub
     Private Sub Form40_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' 7 is the No result. Answering No keeps the form open; any other answer re-enables Form6.
-        If MsgBox("画面を閉じますか？", MsgBoxStyle.YesNo, "在庫一覧表") = 7 Then
+        ' Answering No keeps the form open; any other answer re-enables Form6.
+        If MsgBox("画面を閉じますか？", MsgBoxStyle.YesNo, "在庫一覧表") = MsgBoxResult.No Then
             e.Cancel = True
         Else
             Form6.Enabled = True
