@@ -18,15 +18,15 @@ Public Class JanUpdateTests
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port & "/")
         Try
             ' The server is up once it takes a connection; under load Mono may take more than a second.
-            For tries As Integer = 1 To 100
-                Try
-                    Using c As New TcpClient("127.0.0.1", port)
-                    End Using
-                    Exit For
-                Catch ex As SocketException
-                    Threading.Thread.Sleep(100)
-                End Try
-            Next
+            Harness.WaitFor(Function()
+                                Try
+                                    Using c As New TcpClient("127.0.0.1", port)
+                                    End Using
+                                    Return True
+                                Catch ex As SocketException
+                                    Return False
+                                End Try
+                            End Function, "the MEDIS stand-in")
             Harness.RunChild("JanUpdateTests.Update", home)
             Assert.True(File.Exists(Path.Combine(home, "weltera_stock", "MEDIS.TXT")))
             Assert.True(File.Exists(Path.Combine(home, "weltera_stock", "medis20261201.txt")))
