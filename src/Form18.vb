@@ -272,6 +272,10 @@ Public Class Form18
         DataGridView1.Columns(9).ReadOnly = True : DataGridView1.Columns(10).ReadOnly = True : DataGridView1.Columns(11).ReadOnly = True
         ' Counted stock and date are read-only in the grid; they are entered through Form19.
         DataGridView1.Columns(14).ReadOnly = True : DataGridView1.Columns(15).ReadOnly = True
+        ' No header sorts: a sort would empty or move the counts, which only the grid rows hold.
+        For Each col As DataGridViewColumn In DataGridView1.Columns
+            col.SortMode = DataGridViewColumnSortMode.NotSortable
+        Next
 
 
         ' For a saved draft, b_amount replaces the computed book stock and a_amount fills the

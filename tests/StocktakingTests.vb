@@ -201,6 +201,15 @@ Public Class StocktakingTests
                           Harness.Click(f, "Button4")
                           Assert.Equal("数値以外は入力できません。", Harness.Messages.Last())
                           Count(CountWindow(f, "620001303"), "40", Today.AddDays(-1))
+                          ' A user's click on the 実在庫 header, then on the 薬品名 header, leaves each count on its drug.
+                          Dim g As DataGridView = Harness.Ctl(Of DataGridView)(f, "DataGridView1")
+                          For Each col As Integer In {14, 1}
+                              Dim cell As Drawing.Rectangle = g.GetCellDisplayRectangle(col, -1, False)
+                              For Each m As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+                                  GetType(DataGridView).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New MouseEventArgs(MouseButtons.Left, 1, cell.X + 2, cell.Y + 2, 0)})
+                              Next
+                          Next
+                          Application.DoEvents()
                           Harness.Answer("OK")
                           Harness.Click(f, "Button4")
                           Assert.Equal("すべて在庫入力されていません", Harness.Messages.Last())
